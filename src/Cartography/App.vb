@@ -93,6 +93,10 @@ Namespace Cartography
         ' La precisione richiesta per le formule e i campi del form
         Public Const Epsln As Double = 0.0000000001
 
+        ' pi / 2 e pi / 4, usati dalle proiezioni
+        Public Const HalfPi As Double = Math.PI / 2
+        Public Const QuarterPi As Double = Math.PI / 4
+
         ' formato letto dal clipboard sulla compilazione della coordinata
         Public Const cClipCoordinatesFormat As String = "Cartography.ClipCoordinatesType"
 
