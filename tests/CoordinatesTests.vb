@@ -1,5 +1,7 @@
 Imports Cartography.Coordinates
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class CoordinatesTests
 
     Friend Shared Function Ed50() As XsdDatums.datumType
@@ -37,6 +39,29 @@ Public Class CoordinatesTests
         Dim p = Functions.ConvDatum(New GeoCoordRad(DegToRad(12.4922), DegToRad(41.8902), 0), FunctionsMap.SetDatumDefault(), Ed50())
         Assert.Equal(41.891190361, RadToDeg(p.Latitude), 0.00000001)
         Assert.Equal(12.493126096, RadToDeg(p.Longitude), 0.00000001)
+    End Sub
+
+    <Fact>
+    Public Sub SevenParameterShiftAndEcef()
+        Dim bessel As New XsdDatums.datumType
+        Dim f As Double = 1 / 299.1528128
+        bessel.name = "Potsdam"
+        bessel.rMajor = 6377397.155
+        bessel.rMinor = bessel.rMajor * (1 - f)
+        bessel.eccentricity = Math.Sqrt(2 * f - f * f)
+        bessel.eccentricitySec = Math.Sqrt(bessel.rMajor ^ 2 - bessel.rMinor ^ 2) / bessel.rMinor
+        bessel.centerX = 598.1 : bessel.centerY = 73.7 : bessel.centerZ = 418.2
+        bessel.rotationX = 0.202 : bessel.rotationY = 0.041 : bessel.rotationZ = -2.455
+        bessel.scaling = 6.7
+        Dim p = Functions.ConvDatum(New GeoCoordRad(DegToRad(13.4), DegToRad(52.5), 0), bessel, FunctionsMap.SetDatumDefault())
+        Assert.Equal(52.4985963364, RadToDeg(p.Latitude), 0.00000001)
+        Assert.Equal(13.3982587905, RadToDeg(p.Longitude), 0.00000001)
+
+        Dim ecef = New GeoCoordRad(DegToRad(12.4922), DegToRad(41.8902), 100).ToGeoCoordECEF(FunctionsMap.SetDatumDefault())
+        Assert.Equal(4642647.502, ecef.X, 0.001)
+        Assert.Equal(1028587.098, ecef.Y, 0.001)
+        Assert.Equal(4236599.6, ecef.Z, 0.001)
+        Assert.Equal(100, ecef.ToGeoCoordRad(FunctionsMap.SetDatumDefault()).Height, 0.001)
     End Sub
 
     <Fact>

@@ -394,7 +394,7 @@ Public Module Functions
             Return ((Degrees >= MinDeg) And (Degrees <= MaxDeg))
         Else
             ' VB And binds tighter than Or, so this reads as two separate ranges joined by Or.
-            Return ((Degrees >= MinDeg) And (Degrees <= 359) Or _
+            Return ((Degrees >= MinDeg) And (Degrees < 360) Or _
                     (Degrees >= 0) And (Degrees <= MaxDeg))
         End If
 

@@ -790,10 +790,10 @@ Public Module FunctionsMap
             End If
         End If
         If Not IsNothing(lMap.altGrid) Then
-            If lMap.altGrid.pnorthIncrementSpecified = True Or lMap.altGrid.pnorthIncrementSpecified = True Then
+            If lMap.altGrid.peastIncrementSpecified = True Or lMap.altGrid.pnorthIncrementSpecified = True Then
                 lMapInfo = lMapInfo & vbNewLine
                 lMapInfo = lMapInfo & My.Resources.Messages.MapAltGrid & vbNewLine
-                If lMap.altGrid.pnorthIncrementSpecified Then lMapInfo = lMapInfo & lSpaces & My.Resources.Messages.MapIncrEast & ": " & lMap.altGrid.eastIncrement.ToString(AppCultureInfo) & " " & My.Resources.Messages.MapMeters & vbNewLine
+                If lMap.altGrid.peastIncrementSpecified Then lMapInfo = lMapInfo & lSpaces & My.Resources.Messages.MapIncrEast & ": " & lMap.altGrid.eastIncrement.ToString(AppCultureInfo) & " " & My.Resources.Messages.MapMeters & vbNewLine
                 If lMap.altGrid.pnorthIncrementSpecified Then lMapInfo = lMapInfo & lSpaces & My.Resources.Messages.MapIncrNorth & ": " & lMap.altGrid.northIncrement.ToString(AppCultureInfo) & " " & My.Resources.Messages.MapMeters & vbNewLine
             End If
         End If

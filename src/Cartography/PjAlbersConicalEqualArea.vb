@@ -197,7 +197,7 @@ Public Module PjAlbersConicalEqualArea
             vRho = (vX ^ 2 + (vRhoCent - vY) ^ 2) ^ 0.5
 
             Dim vQp As Double
-            vQp = (vC - (vRho ^ 2 * vN ^ 2) / Datum.rMajor ^ 2) / vN
+            vQp = (vC - ((vRho / Convert.ToDouble(Projection.scaleY)) ^ 2 * vN ^ 2) / Datum.rMajor ^ 2) / vN
 
             Dim vBeta As Double
             ' The divisor is q at 90°, 1 - (1-e²)/(2e)·ln((1-e)/(1+e)), so at the pole the

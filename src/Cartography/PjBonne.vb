@@ -187,8 +187,8 @@ Public Module PjBonne
             ' At or beyond a pole longitude is undefined, so the center longitude is returned.
             If System.Math.Abs(vLambda) >= Math.PI / 2 Then
                 vTheta = vLonCent
-            ElseIf (vLonCent < 0) Then
-                vTheta = vLonCent + vRho * System.Math.Atan(-vX / vY - (Datum.rMajor * vM1 / System.Math.Sin(vLatCent))) / (Datum.rMajor * vN)
+            ElseIf (vLatCent < 0) Then
+                vTheta = vLonCent + vRho * System.Math.Atan(-vX / (vY - Datum.rMajor * vM1 / System.Math.Sin(vLatCent))) / (Datum.rMajor * vN)
             Else
                 vTheta = vLonCent +
              vRho * System.Math.Atan(vX / (Datum.rMajor * vM1 / System.Math.Sin(vLatCent) - vY)) / (Datum.rMajor * vN)
