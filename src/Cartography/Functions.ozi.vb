@@ -195,19 +195,19 @@ Public Module FunctionsOzi
 
             ' Corners 1 to 4 are NW, NE, SE, SW, the same order WriteFile pairs with the MMPXY
             ' pixel corners.
-            If aryfield(0).Trim().ToLower.StartsWith("mmpll,1") Then
+            If riga.Trim().ToLower.StartsWith("mmpll,1") Then
               OziNWLon = Decimal.Parse(aryfield(2).Trim(), AppCultureInfo)
               OziNWLat = Decimal.Parse(aryfield(3).Trim(), AppCultureInfo)
             End If
-            If aryfield(0).Trim().ToLower.StartsWith("mmpll,2") Then
+            If riga.Trim().ToLower.StartsWith("mmpll,2") Then
               OziNELon = Decimal.Parse(aryfield(2).Trim(), AppCultureInfo)
               OziNELat = Decimal.Parse(aryfield(3).Trim(), AppCultureInfo)
             End If
-            If aryfield(0).Trim().ToLower.StartsWith("mmpll,3") Then
+            If riga.Trim().ToLower.StartsWith("mmpll,3") Then
               OziSELon = Decimal.Parse(aryfield(2).Trim(), AppCultureInfo)
               OziSELat = Decimal.Parse(aryfield(3).Trim(), AppCultureInfo)
             End If
-            If aryfield(0).Trim().ToLower.StartsWith("mmpll,4") Then
+            If riga.Trim().ToLower.StartsWith("mmpll,4") Then
               OziSWLon = Decimal.Parse(aryfield(2).Trim(), AppCultureInfo)
               OziSWLat = Decimal.Parse(aryfield(3).Trim(), AppCultureInfo)
             End If

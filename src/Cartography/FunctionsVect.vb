@@ -2621,7 +2621,7 @@ Public Module FunctionsVect
         End If
 
         ' verifica se sono uguali i datum (quindi non serve la conversione)
-        If datumOut.name = datumInp.name Then Return geoRad
+        If IsNothing(geoRad) OrElse datumOut.name = datumInp.name Then Return geoRad
 
         ' datum differenti (quindi serve la conversione)
         Return ConvDatum(geoRad, datumInp, datumOut)
@@ -2692,7 +2692,7 @@ Public Module FunctionsVect
         End If
 
         ' verifica se sono uguali i datum (quindi non serve la conversione)
-        If datumOut.name = datumInp.name Then
+        If IsNothing(geoCoordRadTmp) OrElse datumOut.name = datumInp.name Then
             geoRad = geoCoordRadTmp
         Else
             ' datum differenti (quindi serve la conversione)
@@ -2700,7 +2700,7 @@ Public Module FunctionsVect
         End If
 
         ' A Nothing result tells callers to drop the point.
-        cartOut = geoRad.ProjectionForward(datumOut, projectionOut)
+        If Not IsNothing(geoRad) Then cartOut = geoRad.ProjectionForward(datumOut, projectionOut)
         If IsNothing(cartOut) Or IsNothing(geoRad) Then
             Return Nothing
         Else
