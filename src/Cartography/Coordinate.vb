@@ -1296,8 +1296,8 @@ Public Class Coordinate
         Dim iData As IDataObject = Clipboard.GetDataObject()
 
         ' This format name must match the one used in the Copy and Paste handlers exactly, or
-        ' pasting is never offered.
-        If iData.GetDataPresent("Cartography.ClipCoordinatesType") Then
+        ' pasting is never offered. An empty clipboard (Nothing on Mono) offers nothing to paste.
+        If iData IsNot Nothing AndAlso iData.GetDataPresent("Cartography.ClipCoordinatesType") Then
             Dim copiedData As Cartography.ClipCoordinatesType = CType(iData.GetData("Cartography.ClipCoordinatesType"), Cartography.ClipCoordinatesType)
             'verifica che vi sia un dato valido negli appunti
             If Not IsNothing(copiedData) AndAlso Not IsNothing(copiedData.ClipDatum) AndAlso Not IsNothing(copiedData.ClipCoordinates) Then
@@ -1329,7 +1329,7 @@ Public Class Coordinate
         'recupera i dati contenuti negli appa negli appunti
         Dim iData As IDataObject = Clipboard.GetDataObject()
 
-        If iData.GetDataPresent("Cartography.ClipCoordinatesType") Then
+        If iData IsNot Nothing AndAlso iData.GetDataPresent("Cartography.ClipCoordinatesType") Then
             Dim copiedData As Cartography.ClipCoordinatesType = CType(iData.GetData("Cartography.ClipCoordinatesType"), Cartography.ClipCoordinatesType)
             'verifica che vi sia un dato valido negli appunti
             If Not IsNothing(copiedData) AndAlso Not IsNothing(copiedData.ClipDatum) AndAlso Not IsNothing(copiedData.ClipCoordinates) Then

@@ -41,6 +41,7 @@ Public Class Satellites
         End Get
         Set(ByVal Value As SatellitesType)
             mSatellites = Value
+            Me.Invalidate()
         End Set
     End Property
 
