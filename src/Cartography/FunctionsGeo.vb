@@ -84,8 +84,8 @@ Public Module FunctionsGeo
             ' Only the first place element is used when several are returned. Parsing uses
             ' App.AppCultureInfo, so the decimal separator does not depend on the machine's
             ' regional settings.
-            Geocoding.Longitude = Double.Parse(documentXml.Item("searchresults").Item("place").Attributes.Item("lon").InnerText, App.AppCultureInfo.NumberFormat)
-            Geocoding.Latitude = Double.Parse(documentXml.Item("searchresults").Item("place").Attributes.Item("lat").InnerText, App.AppCultureInfo.NumberFormat)
+            Geocoding.Longitude = Double.Parse(documentXml.Item("searchresults").Item("place").Attributes.ItemOf("lon").InnerText, App.AppCultureInfo.NumberFormat)
+            Geocoding.Latitude = Double.Parse(documentXml.Item("searchresults").Item("place").Attributes.ItemOf("lat").InnerText, App.AppCultureInfo.NumberFormat)
         Catch ex As Exception
             Geocoding.ErrorText = ex.Message & vbNewLine & My.Resources.Messages.CheckInternetConnection
         End Try
