@@ -1,10 +1,13 @@
 ' The library's example: a host form holding one of each control, fed by an NMEA file replay.
+' With "sheet <class> <sheet number>" it lays out one map sheet instead (see Sheet.vb).
 Module Program
     <STAThread>
-    Sub Main(args As String())
+    Function Main(args As String()) As Integer
+        If args.Length = 3 AndAlso args(0) = "sheet" Then Return Sheet.Run(args(1), args(2))
         Application.EnableVisualStyles()
         Application.Run(New ExampleForm(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "track.nmea")))
-    End Sub
+        Return 0
+    End Function
 End Module
 
 Class ExampleForm

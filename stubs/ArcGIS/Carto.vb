@@ -97,8 +97,21 @@ Namespace ESRI.ArcGIS.Carto
     Public Class GraphicElement
         Implements IElement
 
+        Private shape As IGeometry
+
         Public Property Name As String = ""
+
+        ''' <summary>
+        ''' The element keeps a copy of the geometry it is given.
+        ''' </summary>
         Public Property Geometry As IGeometry Implements IElement.Geometry
+            Get
+                Return shape
+            End Get
+            Set(value As IGeometry)
+                shape = If(TypeOf value Is GeometryObject, CType(CType(value, GeometryObject).CloneGeometry(), IGeometry), value)
+            End Set
+        End Property
 
         Public Overridable Sub QueryBounds(Display As IDisplay, Bounds As IEnvelope) Implements IElement.QueryBounds
             Dim e = Geometry.Envelope

@@ -163,9 +163,11 @@ Namespace ESRI.ArcGIS.Geodatabase
 
         Friend Shared Function Open(path As String) As Workspace
             path = path.TrimEnd("\"c, "/"c)
+            ' Either separator names the same workspace.
+            Dim key = path.Replace("\"c, "/"c)
             SyncLock Opened
-                If Not Opened.ContainsKey(path) Then Opened(path) = New Workspace(path)
-                Return Opened(path)
+                If Not Opened.ContainsKey(key) Then Opened(key) = New Workspace(path)
+                Return Opened(key)
             End SyncLock
         End Function
 

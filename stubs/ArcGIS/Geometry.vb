@@ -103,7 +103,7 @@ Namespace ESRI.ArcGIS.Geometry
         ''' <summary>
         ''' A copy of the same kind, with the same vertices and spatial reference.
         ''' </summary>
-        Friend Function CloneGeometry() As GeometryObject
+        Public Function CloneGeometry() As GeometryObject
             Dim copy = CType(Activator.CreateInstance(Me.GetType()), GeometryObject)
             copy.SpatialReference = SpatialReference
             copy.CopyFrom(Me)

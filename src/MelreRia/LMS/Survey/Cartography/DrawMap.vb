@@ -2166,7 +2166,7 @@ doloop:         pfeature = pCurosr.NextFeature()
             n = CInt(Nstr)
             str = CStr(n - 1)
             If n < 11 Then
-                ChangeString = NowChar & "0" & str & "G" & TFMC.Substring(5, 3) & "096"
+                ChangeString = NowChar & "0" & str & "G" & TFMC.Substring(4, 3) & "096"
             Else
                 ChangeString = NowChar & str & "G" & TFMC.Substring(4, 3) & "096"
             End If
