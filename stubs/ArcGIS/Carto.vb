@@ -273,10 +273,6 @@ Namespace ESRI.ArcGIS.Carto
             Return Elements(position - 1).Key
         End Function
 
-        Public Function ZOrder(element As IElement) As Integer
-            Return Elements.First(Function(e) e.Key Is element).Value
-        End Function
-
         Public Function FindFrame(frameObject As Object) As IFrameElement Implements IGraphicsContainer.FindFrame
             Return Elements.Select(Function(e) TryCast(e.Key, MapFrame)).FirstOrDefault(Function(f) f IsNot Nothing AndAlso f.Map Is frameObject)
         End Function

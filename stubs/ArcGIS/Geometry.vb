@@ -239,26 +239,6 @@ Namespace ESRI.ArcGIS.Geometry
             If SpatialReference Is Nothing Then SpatialReference = inPoint.SpatialReference
         End Sub
 
-        Public Property FromPoint As IPoint
-            Get
-                Return Point(0)
-            End Get
-            Set(value As IPoint)
-                If PointCount = 0 Then AddPoint(value) Else Parts(0)(0) = New Double() {value.X, value.Y}
-            End Set
-        End Property
-
-        Public Property ToPoint As IPoint
-            Get
-                Return Point(PointCount - 1)
-            End Get
-            Set(value As IPoint)
-                If PointCount = 0 Then AddPoint(value) : Return
-                Dim last = Parts(Parts.Count - 1)
-                If PointCount = 1 Then last.Add(New Double() {value.X, value.Y}) Else last(last.Count - 1) = New Double() {value.X, value.Y}
-            End Set
-        End Property
-
         Public Overridable ReadOnly Property Boundary As IGeometry Implements ITopologicalOperator.Boundary
             Get
                 Dim ends As New Multipoint With {.SpatialReference = SpatialReference}
@@ -359,27 +339,37 @@ Namespace ESRI.ArcGIS.Geometry
         End Function
     End Class
 
-    Public Class Polyline
+    ''' <summary>
+    ''' A polyline or polygon: its first and last vertices are its end points.
+    ''' </summary>
+    Public MustInherit Class CurveGeometry
         Inherits PartsGeometry
+        Implements ICurve
+
+        Public Property FromPoint As IPoint Implements ICurve.FromPoint
+            Get
+                Return Point(0)
+            End Get
+            Set(value As IPoint)
+                If PointCount = 0 Then AddPoint(value) Else Parts(0)(0) = New Double() {value.X, value.Y}
+            End Set
+        End Property
+
+        Public Property ToPoint As IPoint Implements ICurve.ToPoint
+            Get
+                Return Point(PointCount - 1)
+            End Get
+            Set(value As IPoint)
+                If PointCount = 0 Then AddPoint(value) : Return
+                Dim last = Parts(Parts.Count - 1)
+                If PointCount = 1 Then last.Add(New Double() {value.X, value.Y}) Else last(last.Count - 1) = New Double() {value.X, value.Y}
+            End Set
+        End Property
+    End Class
+
+    Public Class Polyline
+        Inherits CurveGeometry
         Implements IPolyline
-
-        Public Shadows Property FromPoint As IPoint Implements ICurve.FromPoint
-            Get
-                Return MyBase.FromPoint
-            End Get
-            Set(value As IPoint)
-                MyBase.FromPoint = value
-            End Set
-        End Property
-
-        Public Shadows Property ToPoint As IPoint Implements ICurve.ToPoint
-            Get
-                Return MyBase.ToPoint
-            End Get
-            Set(value As IPoint)
-                MyBase.ToPoint = value
-            End Set
-        End Property
     End Class
 
     Public Class PolylineClass
@@ -387,26 +377,8 @@ Namespace ESRI.ArcGIS.Geometry
     End Class
 
     Public Class Polygon
-        Inherits PartsGeometry
+        Inherits CurveGeometry
         Implements IPolygon
-
-        Public Shadows Property FromPoint As IPoint Implements ICurve.FromPoint
-            Get
-                Return MyBase.FromPoint
-            End Get
-            Set(value As IPoint)
-                MyBase.FromPoint = value
-            End Set
-        End Property
-
-        Public Shadows Property ToPoint As IPoint Implements ICurve.ToPoint
-            Get
-                Return MyBase.ToPoint
-            End Get
-            Set(value As IPoint)
-                MyBase.ToPoint = value
-            End Set
-        End Property
 
         ''' <summary>
         ''' The rings as a polyline.
