@@ -489,7 +489,8 @@ Namespace ESRI.ArcGIS.Geometry
         Public ReadOnly Property Point(i As Integer) As IPoint Implements IPointCollection.Point
             Get
                 Dim p As New Point With {.SpatialReference = SpatialReference}
-                p.PutCoords(Ring()(i)(0), Ring()(i)(1))
+                Dim corner = Ring()(i)
+                p.PutCoords(corner(0), corner(1))
                 Return p
             End Get
         End Property
