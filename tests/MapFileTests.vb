@@ -132,9 +132,10 @@ Border and Scale
         Assert.Equal(13D, tuner.GpsTunerGrefPntCollection(1).lon)
         Assert.Equal(46.5D, tuner.GpsTunerBoundsMinLat)
         Assert.Equal(92.7D, tuner.GpsTunerScaleY)
+        tuner.GpsTunerImageFileName = "C:\maps\Città alta.jpg"
         tuner.WriteFile(TempFile("out.cal"))
         Dim back As New FunctionsGpsTuner.GpsTunerMaps(TempFile("out.cal"))
-        Assert.Equal("map.jpg", back.GpsTunerImageFileName)
+        Assert.Equal("C:\maps\Città alta.jpg", back.GpsTunerImageFileName)
         Assert.Equal(600, back.GpsTunerGrefPntCollection(1).y)
         Assert.Equal(13D, back.GpsTunerBoundsMaxLon)
         Assert.Equal(48.6D, back.GpsTunerScaleX)

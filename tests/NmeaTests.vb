@@ -8,7 +8,7 @@ Public Class NmeaTests
     End Function
 
     <Fact>
-    Public Sub ReplaysAFileAndSkipsABadChecksum()
+    Public Sub ReplaysAFileLineByLine()
         Dim nmea As New NmeaComm
         Dim events As New List(Of String)
         Dim positions As New List(Of Double())
@@ -43,12 +43,14 @@ Public Class NmeaTests
         nmea.StartReceiveSimulationFile(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "replay.nmea"), FunctionsMap.SetDatumDefault(), 1)
         Assert.True(WaitFor(done))
 
-        Assert.Equal(3, positions.Count)
-        Assert.All(positions, Sub(p)
+        ' The fourth line's checksum is wrong, but a replayed line is parsed all the same.
+        Assert.Equal(4, positions.Count)
+        Assert.Equal({-40.0, -20.0}, positions(3))
+        Assert.All(positions.Take(3), Sub(p)
                                   Assert.Equal(48.1173, p(0), 0.000001)
                                   Assert.Equal(11.516666667, p(1), 0.000001)
                               End Sub)
-        Assert.DoesNotContain("lost", events)
+        Assert.Equal(1, events.Where(Function(e) e = "lost").Count)
         Assert.Equal(3, events.Where(Function(e) e = "fix").Count)
         Assert.Contains("time 12:35:19.250", events)
         Assert.Contains("speed 41.4848", events)

@@ -77,6 +77,19 @@ Public Class ProjectionTests
     End Sub
 
     <Fact>
+    Public Sub HotineInverseWithNorthWestAzimuth()
+        Dim grs80 = FunctionsMap.SetDatumDefault()
+        grs80.eccentricity = Math.Sqrt(2 / 298.257222101 - 1 / 298.257222101 ^ 2)
+        Dim p = Proj("Hotine Oblique Mercator", -86, 45.3091666667, 0.9996, 0, 0, 337.25556, 337.25556)
+        Dim c = Geo(-84.5, 44.8).ProjectionForward(grs80, p)
+        Assert.Equal(118630.098, c.X, 0.01)
+        Assert.Equal(-55467.655, c.Y, 0.01)
+        Dim back = c.ProjectionInverse(grs80, p)
+        Assert.Equal(-84.5, RadToDeg(back.Longitude), 0.000001)
+        Assert.Equal(44.8, RadToDeg(back.Latitude), 0.000001)
+    End Sub
+
+    <Fact>
     Public Sub AdjustProjParametersResetsUnusedAndDefaultsBonneCentre()
         Dim bonne As New XsdProjections.projectionType
         bonne.name = "Bonne"

@@ -153,7 +153,7 @@ Public Module FunctionsGpsTuner
             ' FileMode.Create replaces an existing file, and FileShare.None blocks other access
             ' while writing.
             Dim myfilestream As New FileStream(FileGpsTuner, FileMode.Create, FileAccess.Write, FileShare.None)
-            Dim myStreamWriter As New StreamWriter(CType(myfilestream, Stream))
+            Dim myStreamWriter As New StreamWriter(CType(myfilestream, Stream), System.Text.Encoding.Default)
             myStreamWriter.Write("Map Calibration data file v3.0" & vbNewLine)
             myStreamWriter.Write(GpsTunerImageFileName & vbNewLine)
             myStreamWriter.Write(GpsTunerSizeWidth.ToString & vbNewLine)

@@ -364,10 +364,10 @@ Partial Public Class NmeaComm
                     Exit Do
                 End If
 
-                ' Each line is passed on as one sentence once its checksum is valid, as on the
-                ' serial port. ParseSentence drops lines it cannot parse.
+                ' Each line is passed on as one sentence without a checksum test. ParseSentence
+                ' drops lines it cannot parse.
                 Dim mLine As String = mSwFile.ReadLine
-                If IsValid(mLine) Then ParseSentence(mLine)
+                ParseSentence(mLine)
                 System.Threading.Thread.Sleep(mNmeaSimTime)
 
             End If

@@ -243,11 +243,6 @@ Module PjObliqueMercator
             'Longitude
             '---------
             Dim uPrime As Double = Math.Atan((S1 * Math.Cos(Parallel) - Colon * Math.Sin(Parallel)) / Math.Cos(UU * V2 / Radius))
-            ' After this step uPrime is never positive, so the returned longitude is never less
-            ' than Longitude.
-            If uPrime > 0 Then
-                uPrime = uPrime - Math.PI
-            End If
 
             ' No wrap is applied here; a Lambda beyond +/-pi returns Nothing at the range check.
             Dim Lambda As Double = Longitude - uPrime / UU
