@@ -224,15 +224,12 @@ Public Class Compass
             ' normalizzazione gradi
             If (Value <> Single.MinValue) Then
                 ' Brings the angle into [0, 360): 725 becomes 5 and -30 becomes 330.
-                ' Single.MinValue is left as is because it marks a hidden needle. At that
-                ' magnitude, adding 360 leaves the value unchanged, so the second loop would never
-                ' end.
-                Do Until (Value < 360)
-                    Value -= 360
-                Loop
-                Do Until (Value >= 0)
+                ' Single.MinValue is left as is because it marks a hidden needle; normalising it
+                ' would lose the marker.
+                Value = Value Mod 360
+                If (Value < 0) Then
                     Value += 360
-                Loop
+                End If
             End If
 
             lValue1 = Value
@@ -250,12 +247,10 @@ Public Class Compass
             ' normalizzazione gradi
             If (Value <> Single.MinValue) Then
                 ' Same normalisation and Single.MinValue marker as Value1.
-                Do Until (Value < 360)
-                    Value -= 360
-                Loop
-                Do Until (Value >= 0)
+                Value = Value Mod 360
+                If (Value < 0) Then
                     Value += 360
-                Loop
+                End If
             End If
 
             lValue2 = Value
@@ -272,12 +267,10 @@ Public Class Compass
 
         Set(ByVal Value As Single)
             ' normalizzazione gradi
-            Do Until (Value < 360)
-                Value -= 360
-            Loop
-            Do Until (Value >= 0)
+            Value = Value Mod 360
+            If (Value < 0) Then
                 Value += 360
-            Loop
+            End If
 
             ' Always in [0, 360) here. Every value is normalised, since no marker applies.
             lNorthValue = Value
@@ -400,16 +393,23 @@ Public Class Compass
             lPath.CloseFigure()
 
             ' definisco il bordo del rettangolo di cui creo l'oggetto
-            lGraphics.DrawPath(New Pen(mBorderColor, 0), lPath)
+            Using lPen As New Pen(mBorderColor, 0)
+                lGraphics.DrawPath(lPen, lPath)
+            End Using
 
             ' disegno e compilo il path interno
-            lGraphics.FillPath(New SolidBrush(mBorderColor), lPath)
+            Using lBrush As New SolidBrush(mBorderColor)
+                lGraphics.FillPath(lBrush, lPath)
+            End Using
+            lPath.Dispose()
 
             ' creo l'oggetto gradiente
             lGradientBrush = New LinearGradientBrush(lRect, mBackgroundColor1, mBackgroundColor2, LinearGradientMode.ForwardDiagonal)
 
             ' compilo di colore il path esterno
             lGraphics.FillPath(lGradientBrush, lCRPath)
+            lGradientBrush.Dispose()
+            lCRPath.Dispose()
 
             ' creo le tacche della corona ogni 10 gradi
             For lPa As Int32 = 0 To 350 Step 10
@@ -422,11 +422,14 @@ Public Class Compass
 
                 ' imposto il punto di trasformazione degli elementi grafici
                 lGraphics.Transform = lLanMatrix
+                lLanMatrix.Dispose()
 
                 ' disegno le 36 tacche della corona, multipli di 10 ( 360 / 10)
-                lGraphics.DrawLine(New Pen(mMarksColor), _
-                    lx, 1, _
-                    lx, mBorderWidth + 8)
+                Using lPen As New Pen(mMarksColor)
+                    lGraphics.DrawLine(lPen, _
+                        lx, 1, _
+                        lx, mBorderWidth + 8)
+                End Using
             Next
 
             ' reset della trasformazione
@@ -448,22 +451,24 @@ Public Class Compass
             Dim lwtcx As Int32 = mBorderWidth + 10
             Dim lwtcy As Int32 = (Me.Height / 2) - 8
 
-            lGraphics.DrawString("N", _
-                mCardinalPointsFont, _
-                New SolidBrush(mCardinalPointsColor), _
-                lnltcx, lnltcy)
-            lGraphics.DrawString("E", _
-                mCardinalPointsFont, _
-                New SolidBrush(mCardinalPointsColor), _
-                letcx, letcy)
-            lGraphics.DrawString("S", _
-                mCardinalPointsFont, _
-                New SolidBrush(mCardinalPointsColor), _
-                lstcx, lstcy)
-            lGraphics.DrawString("W", _
-                mCardinalPointsFont, _
-                New SolidBrush(mCardinalPointsColor), _
-                lwtcx, lwtcy)
+            Using lBrush As New SolidBrush(mCardinalPointsColor)
+                lGraphics.DrawString("N", _
+                    mCardinalPointsFont, _
+                    lBrush, _
+                    lnltcx, lnltcy)
+                lGraphics.DrawString("E", _
+                    mCardinalPointsFont, _
+                    lBrush, _
+                    letcx, letcy)
+                lGraphics.DrawString("S", _
+                    mCardinalPointsFont, _
+                    lBrush, _
+                    lstcx, lstcy)
+                lGraphics.DrawString("W", _
+                    mCardinalPointsFont, _
+                    lBrush, _
+                    lwtcx, lwtcy)
+            End Using
         Catch ex As Exception
 
         End Try
@@ -476,6 +481,11 @@ Public Class Compass
         lCenterPoint.X = (lRectInner.Width / 2)
         ' The needle tip sits at the top edge (y = 0), so at 0 degrees the needle points at north.
         lCenterPoint.Y = 0
+
+        DisposePath(lArea1a)
+        DisposePath(lArea1b)
+        DisposePath(lArea2a)
+        DisposePath(lArea2b)
 
         ' ago 1
         If (lValue1 <> Single.MinValue) Then
@@ -498,10 +508,14 @@ Public Class Compass
             lArea1a.CloseFigure()
 
             ' definisco il bordo del rettangolo di cui creo l'oggetto
-            lGraphics.DrawPath(New Pen(mNeedle1AColor, 1), lArea1a)
+            Using lPen As New Pen(mNeedle1AColor, 1)
+                lGraphics.DrawPath(lPen, lArea1a)
+            End Using
 
             ' disegno e compilo il path interno
-            lGraphics.FillPath(New SolidBrush(mNeedle1AColor), lArea1a)
+            Using lBrush As New SolidBrush(mNeedle1AColor)
+                lGraphics.FillPath(lBrush, lArea1a)
+            End Using
 
             ' faccia B dell'ago 1
             lPoints = New PointF() {lCenterPoint, New PointF(lGraphicsCenter.X + _
@@ -516,10 +530,15 @@ Public Class Compass
             lArea1b.CloseFigure()
 
             ' definisco il bordo del rettangolo di cui creo l'oggetto
-            lGraphics.DrawPath(New Pen(mNeedle1BColor, 1), lArea1b)
+            Using lPen As New Pen(mNeedle1BColor, 1)
+                lGraphics.DrawPath(lPen, lArea1b)
+            End Using
 
             ' disegno e compilo il path interno
-            lGraphics.FillPath(New SolidBrush(mNeedle1BColor), lArea1b)
+            Using lBrush As New SolidBrush(mNeedle1BColor)
+                lGraphics.FillPath(lBrush, lArea1b)
+            End Using
+            lLanMatrix.Dispose()
         End If
 
         ' ago 2
@@ -540,10 +559,14 @@ Public Class Compass
             lArea2a.CloseFigure()
 
             ' definisco il bordo del rettangolo di cui creo l'oggetto
-            lGraphics.DrawPath(New Pen(mNeedle2AColor, 1), lArea2a)
+            Using lPen As New Pen(mNeedle2AColor, 1)
+                lGraphics.DrawPath(lPen, lArea2a)
+            End Using
 
             ' disegno e compilo il path interno
-            lGraphics.FillPath(New SolidBrush(mNeedle2AColor), lArea2a)
+            Using lBrush As New SolidBrush(mNeedle2AColor)
+                lGraphics.FillPath(lBrush, lArea2a)
+            End Using
 
             ' faccia B dell'ago 2
             lMPoints = New PointF() {lCenterPoint, New PointF(lGraphicsCenter.X + _
@@ -556,10 +579,15 @@ Public Class Compass
             lArea2b.CloseFigure()
 
             ' definisco il bordo del rettangolo di cui creo l'oggetto
-            lGraphics.DrawPath(New Pen(mNeedle2BColor, 1), lArea2b)
+            Using lPen As New Pen(mNeedle2BColor, 1)
+                lGraphics.DrawPath(lPen, lArea2b)
+            End Using
 
             ' disegno e compilo il path interno
-            lGraphics.FillPath(New SolidBrush(mNeedle2BColor), lArea2b)
+            Using lBrush As New SolidBrush(mNeedle2BColor)
+                lGraphics.FillPath(lBrush, lArea2b)
+            End Using
+            lLanMatrix.Dispose()
         End If
 
 
@@ -586,6 +614,7 @@ Public Class Compass
         If (Not IsNothing(lArea2b)) Then
             lArea2b.Transform(iMatrix)
         End If
+        iMatrix.Dispose()
 
         ' dimensione ellisse centrale
         lSizeCenter = (mNeedlesWidth / 2)
@@ -601,10 +630,15 @@ Public Class Compass
         lPath.CloseFigure()
 
         ' definisco il bordo del rettangolo di cui creo l'oggetto
-        lGraphics.DrawPath(New Pen(mCenterColor, 1), lPath)
+        Using lPen As New Pen(mCenterColor, 1)
+            lGraphics.DrawPath(lPen, lPath)
+        End Using
 
         ' disegno e compilo il path interno
-        lGraphics.FillPath(New SolidBrush(mCenterColor), lPath)
+        Using lBrush As New SolidBrush(mCenterColor)
+            lGraphics.FillPath(lBrush, lPath)
+        End Using
+        lPath.Dispose()
     End Sub
 
     Protected Overrides Sub OnResize(ByVal e As EventArgs)
@@ -621,6 +655,14 @@ Public Class Compass
         Me.Invalidate()
     End Sub
 
+    ' libera un percorso di hit-test e lo azzera
+    Private Shared Sub DisposePath(ByRef aPath As GraphicsPath)
+        If (Not IsNothing(aPath)) Then
+            aPath.Dispose()
+        End If
+        aPath = Nothing
+    End Sub
+
     ''' <summary>
     ''' Needle 1 is tested first, so where both needles overlap, its tip text wins. The hit areas
     ''' come from the latest paint.
@@ -629,7 +671,7 @@ Public Class Compass
         ' altezza e larghezza della finestra libera
         Dim lX1, lY1, lX2, lY2 As Int32
 
-        If (lNeedleTip1 <> "" AndAlso lblTip.Visible = False) Then
+        If (lNeedleTip1 <> "") Then
             ' calcolo la posizione dell'ago 1
             Dim lI1a, lI1b As Int32
 
