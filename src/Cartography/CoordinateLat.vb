@@ -352,7 +352,7 @@ Public Class CoordinateLat
                         Return False
                     End If
 
-                    If CInt(DMMtxtLatitudeDeg.Text) < 0 Or CInt(DMMtxtLatitudeDeg.Text) > 90 Then
+                    If CDbl(DMMtxtLatitudeDeg.Text) < 0 Or CDbl(DMMtxtLatitudeDeg.Text) <> System.Math.Floor(CDbl(DMMtxtLatitudeDeg.Text)) Or CDbl(DMMtxtLatitudeDeg.Text) + CDbl(DMMtxtLatitudeMin.Text) / 60 > 90 Then
                         MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "90"), _
                             My.Resources.Messages.Coordinates, _
                             MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -386,7 +386,7 @@ Public Class CoordinateLat
                         Return False
                     End If
 
-                    If CInt(DMStxtLatitudeDeg.Text) < 0 Or CInt(DMStxtLatitudeDeg.Text) > 90 Then
+                    If CInt(DMStxtLatitudeDeg.Text) < 0 Or CInt(DMStxtLatitudeDeg.Text) + CDbl(DMStxtLatitudeMin.Text) / 60 + CDbl(DMStxtLatitudeSec.Text) / 3600 > 90 Then
                         MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "90"), _
                             My.Resources.Messages.Coordinates, _
                             MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -395,7 +395,7 @@ Public Class CoordinateLat
 
                     ' In DMS the minutes must be whole, from 0 to 59, while fractions are carried
                     ' by the seconds. DMM minutes may be fractional but must stay below 60.
-                    If CInt(DMStxtLatitudeMin.Text) < 0 Or CInt(DMStxtLatitudeMin.Text) > 59 Then
+                    If CDbl(DMStxtLatitudeMin.Text) < 0 Or CDbl(DMStxtLatitudeMin.Text) > 59 Or CDbl(DMStxtLatitudeMin.Text) <> System.Math.Floor(CDbl(DMStxtLatitudeMin.Text)) Then
                         MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "59"), _
                             My.Resources.Messages.Coordinates, _
                             MessageBoxButtons.OK, MessageBoxIcon.Error)
