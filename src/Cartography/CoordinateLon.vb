@@ -355,6 +355,10 @@ Public Class CoordinateLon
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "<60"), My.Resources.Messages.Coordinates, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                     Return False
                 End If
+                If CInt(DMMtxtLongitudeDeg.Text) = 180 And CDbl(DMMtxtLongitudeMin.Text) <> 0.0# Then
+                    MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "180"), My.Resources.Messages.Coordinates, MessageBoxButtons.OK, MessageBoxIcon.Hand)
+                    Return False
+                End If
 
             Case 2
                 'DMS
@@ -386,6 +390,10 @@ Public Class CoordinateLon
                 End If
                 If CDbl(DMStxtLongitudeSec.Text) < 0.0# Or CDbl(DMStxtLongitudeSec.Text) >= 60.0# Then
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "<60"), My.Resources.Messages.Coordinates, MessageBoxButtons.OK, MessageBoxIcon.Hand)
+                    Return False
+                End If
+                If CInt(DMStxtLongitudeDeg.Text) = 180 And (CInt(DMStxtLongitudeMin.Text) <> 0 Or CDbl(DMStxtLongitudeSec.Text) <> 0.0#) Then
+                    MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "180"), My.Resources.Messages.Coordinates, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                     Return False
                 End If
 
