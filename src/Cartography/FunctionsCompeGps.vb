@@ -82,6 +82,7 @@ Public Module FunctionsCompeGps
             ' Text is decoded with Encoding.Default, the system ANSI code page, not UTF-8. The
             ' inner reader only supplies fs as the base stream.
             Dim f As New System.IO.StreamReader(New System.IO.StreamReader(fs).BaseStream, System.Text.Encoding.Default)
+            Try
             Dim j As Integer
 
             Dim Index As Integer = -1
@@ -218,6 +219,7 @@ Public Module FunctionsCompeGps
                 End If
 
             Loop
+            Finally
             ' Closing the reader also closes its base stream, so the later calls on fs act on an
             ' already closed stream.
             f.Close()
@@ -225,6 +227,7 @@ Public Module FunctionsCompeGps
 
             f.Dispose()
             fs.Dispose()
+            End Try
 
         End Sub
 
