@@ -43,9 +43,10 @@ Public Class FunctionsEle
             mFileDem = fileDem : mDataDem = Nothing
             If File.Exists(mFileDem) Then
                 Try
-                    Dim sr = New StreamReader(mFileDem, Encoding.Default)
-                    mDataDem = sr.ReadToEnd.ToCharArray
-                    sr.Close()
+                    Dim bytes As Byte() = File.ReadAllBytes(mFileDem)
+                    ' One char a byte, whatever the system code page; the samples are read back from the
+                    ' char codes, big-endian.
+                    mDataDem = Array.ConvertAll(bytes, Function(b) ChrW(b))
                 Catch ex As Exception
                     Return GetElevation
                 End Try
@@ -72,7 +73,7 @@ Public Class FunctionsEle
                     ' column is counted back from it.
                     endOfData += CInt(Functions.Truncate(((59 - shelfGeo.Minutes) * 60 + 60 - shelfGeo.Seconds) / 3))
                 End If
-                GetElevation = Functions.GetShort(mDataDem, endOfData * 2, True)
+                GetElevation = BitConverter.ToInt16(New Byte() {AscW(mDataDem(endOfData * 2 + 1)), AscW(mDataDem(endOfData * 2))}, 0)
             End If
             ' Same layout with 3601 x 3601 samples one arc-second apart, so there is no division
             ' by 3. A file of any other length yields Short.MinValue.
@@ -88,7 +89,7 @@ Public Class FunctionsEle
                 Else
                     endOfData += CInt((59 - shelfGeo.Minutes) * 60 + 60 - shelfGeo.Seconds)
                 End If
-                GetElevation = Functions.GetShort(mDataDem, endOfData * 2, True)
+                GetElevation = BitConverter.ToInt16(New Byte() {AscW(mDataDem(endOfData * 2 + 1)), AscW(mDataDem(endOfData * 2))}, 0)
             End If
         End If
 
