@@ -3,8 +3,8 @@ Imports System.Xml
 Namespace Cartography
 Public Module FunctionsGeo
     ''' <summary>
-    ''' Placeholders are filled by plain text replacement, and the address goes into the URL exactly
-    ''' as passed.
+    ''' Placeholders are filled by plain text replacement, and the address is percent-encoded before
+    ''' it goes into the URL.
     ''' </summary>
     Friend Const cUrlGeocoding As String = "http://nominatim.openstreetmap.org/search?format=xml&q=@ADDR@"
     Friend Const cUrlInverseGeocoding As String = "http://nominatim.openstreetmap.org/reverse?format=xml&lat=@LAT@&lon=@LON@"
@@ -60,7 +60,7 @@ Public Module FunctionsGeo
         Dim response As String
         Geocoding = Nothing
 
-        request = cUrlGeocoding.Replace("@ADDR@", PlaceText)
+        request = cUrlGeocoding.Replace("@ADDR@", Uri.EscapeDataString(If(PlaceText, "")))
         response = ""
         Try
             Dim client = New HttpClient.HttpClient(ProxyHost, ProxyPort, ProxyUserName, ProxyPassword)
