@@ -302,12 +302,12 @@ Public Module FunctionsGpx
 
         ' Find the first available number
         Dim num% = 1
-        ' The list is ascending, so num is always one past the last used value, and the first
+        ' The list is ascending, so num is always one past the highest used value, and the first
         ' value above num marks a gap. For example, 1, 2, 4 sets num to 2, then 3, then 4 > 3
         ' stops with 3. Duplicates such as 1, 1 just set num to 2 twice.
         For i% = 0 To wptNums.Length - 1
             If CInt(wptNums(i%)) > num% Then Exit For
-            num% = CInt(wptNums(i%)) + 1
+            num% = Math.Max(num%, CInt(wptNums(i%)) + 1)
         Next i%
 
         Return num%
