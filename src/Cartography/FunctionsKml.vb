@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports System.Xml
 
 Namespace Cartography
@@ -101,10 +102,10 @@ Public Module FunctionsKml
             End If
 
             Dim child As XmlElement
-            ' Each child node is cast to XmlElement, so a comment or text node directly inside
-            ' GroundOverlay raises an InvalidCastException. Element names are compared lowercased,
+            ' Only element children are read; a comment or other non-element node directly inside
+            ' GroundOverlay is skipped. Element names are compared lowercased,
             ' but the href and box child names are not.
-            For Each child In element.ChildNodes
+            For Each child In element.ChildNodes.OfType(Of XmlElement)()
 
                 If child.Name.ToLower = "name" Then KmlGroundOverlays(mInd).KmlName = child.InnerText
 
@@ -136,11 +137,11 @@ Public Module FunctionsKml
                     Kml22Extensions = True
                     If Not IsNothing(child.Item("coordinates")) Then
                         Dim coords As String = child.Item("coordinates").InnerText
-                        ' Expects exactly four points separated by single spaces, in SW, SE, NE,
+                        ' Expects exactly four points separated by whitespace, in SW, SE, NE,
                         ' NW order, each as lon,lat or lon,lat,alt. For example, "1,2 3,4 5,6 7,8"
-                        ' gives SW lon 1, lat 2. Any other count, such as from line breaks or
-                        ' double spaces, leaves the quad at zero. Altitude stays 0 when omitted.
-                        Dim points As String() = coords.Split(" "c)
+                        ' gives SW lon 1, lat 2. Any other count of points leaves the quad at
+                        ' zero. Altitude stays 0 when omitted.
+                        Dim points As String() = coords.Split(New Char() {}, StringSplitOptions.RemoveEmptyEntries)
                         If points.Length = 4 Then
                             Dim sw As String() = points(0).Split(","c)
                             If sw.Length = 2 Or sw.Length = 3 Then
