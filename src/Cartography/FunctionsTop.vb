@@ -24,7 +24,8 @@ Namespace Cartography
 
 			iCount = -1
 			For i As Integer = 0 To top.toponymCollection.Count - 1
-				If IsNumeric(top.toponymCollection.Item(i).name) Then
+				' Negative names and names beyond the Integer range can never be a new number.
+				If IsNumeric(top.toponymCollection.Item(i).name) AndAlso CDbl(top.toponymCollection.Item(i).name) >= 0 AndAlso CDbl(top.toponymCollection.Item(i).name) <= Integer.MaxValue Then
 					iCount += 1
 					ReDim Preserve Names(iCount)
 					' Zero-padding to a fixed width makes the string sort match numeric order.
