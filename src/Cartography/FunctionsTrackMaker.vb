@@ -57,6 +57,7 @@ Public Module FunctionsTrackMaker
             ' In Binary mode each FileGet reads at the current position. Every read below
             ' therefore depends on all earlier reads having consumed exactly their record's bytes.
             FileOpen(ff, Filename, OpenMode.Binary, OpenAccess.Read)
+            Try
 
             ' FileGet fills a structure through a ValueType argument, so the record is boxed,
             ' read, then assigned back. That assignment narrows from ValueType and compiles only
@@ -183,6 +184,11 @@ Public Module FunctionsTrackMaker
                 End If
             End If
 
+            Catch
+                FileClose(ff)
+                Throw
+            End Try
+
             FileClose(ff)
             ' Runs after the file is closed and needs Grids and Images already filled.
             ImpostaProiezioni()
@@ -205,14 +211,16 @@ Public Module FunctionsTrackMaker
             ProjectionName = ""
             ProjectionCenterLat = 0
 
-            ' Codes 0, 9 and 10 take their parameters from the first image's position, so they
-            ' need at least one image record. Images is Nothing when n_maps is 0.
+            ' Codes 0, 9 and 10 take their parameters from the first image's position. Code 0 keeps
+            ' the file's origin and false northing when there is no image record; 9 and 10 need
+            ' one. Images is Nothing when n_maps is 0.
             Select Case Grids.ngrid
                 Case 0                           'Universal Transver Mercator
                     GridName = "UTM"
                     ProjectionName = "Transverse Mercator"
                     ProjectionCenterLat = 0
                     Grids.falseeast = 500000
+                    If Images IsNot Nothing AndAlso Images.Length > 0 Then
                     ' The first image's y position decides the hemisphere for the whole file: 0 or
                     ' above gives false northing 0, and below 0 gives 10,000,000 m.
                     Grids.falsenorthing = CInt(IIf(Images(0).gposy >= 0, 0, 10000000))
@@ -227,6 +235,7 @@ Public Module FunctionsTrackMaker
                     ' The central meridian is the middle of the zone, (ZoneNum - 31) * 6 + 3. Zone
                     ' 33 gives 15 and zone 29 gives -9.
                     Grids.origin = CDec(((ZoneNum - Int(30.0) - 1) * cZoneDeg) + Int(cZoneDeg / 2))
+                    End If
                     Grids.scale1 = 0.9996
                 Case 1
                     ' Keeps origin, falseeast, falsenorthing and scale1 exactly as read from the
