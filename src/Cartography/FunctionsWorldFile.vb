@@ -28,6 +28,7 @@ Public Class FunctionsWorldFile
         ' TO OPEN THE FILE IN READ MODE 
         Dim fsta As FileStream = New FileStream(Filename, System.IO.FileMode.Open, System.IO.FileAccess.Read)
         Dim sr As New StreamReader(New StreamReader(fsta).BaseStream, System.Text.Encoding.Default)
+        Try
 
         ' READS ALL FILE     
         PixelSizeX = Double.Parse(sr.ReadLine, App.AppCultureInfo)
@@ -39,11 +40,13 @@ Public Class FunctionsWorldFile
         CoordinateX = Double.Parse(sr.ReadLine, App.AppCultureInfo)
         CoordinateY = Double.Parse(sr.ReadLine, App.AppCultureInfo)
 
+        Finally
         ' CLOSE FILE
         sr.Close()
         fsta.Close()
         sr.Dispose()
         fsta.Dispose()
+        End Try
 
     End Sub
 
