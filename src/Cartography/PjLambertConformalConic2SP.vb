@@ -84,9 +84,9 @@ Public Module PjLambertConformalConic2SP
 
             'Planar coordinates
             '------------------
-            mF = n * (GeoPoint.Longitude - Longitude0)
-            ' The longitude difference is not wrapped: a difference of 350 degrees is turned by n
-            ' times 350, not by n times -10.
+            mF = n * Math.IEEERemainder(GeoPoint.Longitude - Longitude0, 2 * Math.PI)
+            ' The longitude difference is wrapped: a difference of 350 degrees is turned by n
+            ' times -10, not by n times 350.
             Dim ProjectedX As Double = Rho * Math.Sin(mF)
             ' Northing is the base radius minus the point's radius, so on the central meridian it
             ' is 0 at the base latitude.
@@ -187,10 +187,10 @@ Public Module PjLambertConformalConic2SP
 
             'Geographic coordinates
             '----------------------
-            mF = Math.Atan(ProjectedX / (RhoBase - ProjectedY))
-            ' Math.Atan returns only -pi/2 to pi/2, so the longitude difference recovered here is
-            ' at most that range divided by n.
-            Dim mLongitude As Double = (mF / n) + Longitude0
+            mF = Math.Atan2(Math.Sign(n) * ProjectedX, Math.Sign(n) * (RhoBase - ProjectedY))
+            ' Math.Atan2 returns -pi to pi, so the longitude difference recovered here is
+            ' at most that range divided by n. The longitude is wrapped into [-pi, pi].
+            Dim mLongitude As Double = Math.IEEERemainder((mF / n) + Longitude0, 2 * Math.PI)
             ' Starts from the spherical value; the loop below adds the eccentricity correction.
             Dim mLatitude As Double = HalfPi - 2 * Math.Atan(mT)
 
