@@ -129,9 +129,9 @@ Public Module PjOrthographic
             '=============
             mDelta = cosC - sinLat0 * Math.Sin(mLatitude)
 
-            ' This also runs for polar centers and replaces the polar longitude unless both mDelta
-            ' and ProjectedX are within 1e-10. At the center point the longitude stays Longitude0.
-            If Math.Abs(mDelta) >= 0.0000000001 Or Math.Abs(ProjectedX) >= 0.0000000001 Then
+            ' This runs only for non-polar centers and keeps the longitude when both mDelta and
+            ' ProjectedX are within 1e-10. At the center point the longitude stays Longitude0.
+            If Math.Abs(Math.Abs(Latitude0) - HalfPi) > 0.0000000001 AndAlso (Math.Abs(mDelta) >= 0.0000000001 Or Math.Abs(ProjectedX) >= 0.0000000001) Then
                 ' Atan2 keeps the quadrant, so a longitude difference beyond +/-90 degrees, which
                 ' can occur near the poles, is recovered.
                 mLongitude = Functions.AdjustRad(Longitude0 + Math.Atan2(ProjectedX * sinC * cosLat0, mDelta * Rho), Math.PI)
