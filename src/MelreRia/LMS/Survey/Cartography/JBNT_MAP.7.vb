@@ -200,13 +200,13 @@ Partial Public Class JBNT_Map
 
 #Region " 根据GZJ的属性确定ID"
     Private Sub setgzjID()
+        Dim Featurecursor As IFeatureCursor = Nothing
         Try
             Dim wsf As IFeatureWorkspace = pWorkSpaceOut
             Dim gzjFC As IFeatureClass = wsf.OpenFeatureClass("GZJ")
 
             Dim tmpStr As String = ""
             Dim i As Integer
-            Dim Featurecursor As IFeatureCursor
             Dim pfeature As IFeature
 
             Dim pWorkspaceFac As IWorkspaceFactory
@@ -231,6 +231,7 @@ Partial Public Class JBNT_Map
             symbolindex = gzjFC.Fields.FindField("RuleID")
             pfeature = Featurecursor.NextFeature
             While Not pfeature Is Nothing
+                tmpStr = ""
 
                 ' Order matters: the 0011/0001 lines win first, then any non-zero ZDJ overrides
                 ' the line-type branches below.
@@ -260,10 +261,10 @@ Partial Public Class JBNT_Map
                 ElseIf pfeature.Value(gzjFC.Fields.FindField("linetype")) = "0010" Then
                     tmpStr = "0010"
                 End If
-                ' An empty code ends the whole pass at once, leaving this and all later rows
-                ' unwritten and the cursor unreleased.
+                ' An empty code leaves this row unwritten and moves on to the next row.
                 If tmpStr.Length = 0 Then
-                    Exit Sub
+                    pfeature = Featurecursor.NextFeature
+                    Continue While
                 End If
 
                 For i = 0 To codedDomain.CodeCount - 1
@@ -279,7 +280,11 @@ Partial Public Class JBNT_Map
             System.Runtime.InteropServices.Marshal.ReleaseComObject(Featurecursor)
             Featurecursor = Nothing
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Information, "提示")
+            If Not Featurecursor Is Nothing Then
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(Featurecursor)
+                Featurecursor = Nothing
+            End If
         End Try
 
     End Sub
@@ -323,7 +328,11 @@ Partial Public Class JBNT_Map
             Featurecursor = Nothing
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Information, "提示")
+            If Not Featurecursor Is Nothing Then
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(Featurecursor)
+                Featurecursor = Nothing
+            End If
         End Try
 
     End Sub
