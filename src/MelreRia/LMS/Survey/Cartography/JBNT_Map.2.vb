@@ -120,7 +120,7 @@ Partial Public Class JBNT_Map
 
     '加载MXD
     Public Sub LoadMXD(ByVal strTCNames As String, ByVal strMXDName As String)
-        ' Any exception ends the load without notice, and the steps already done stay in place.
+        ' Any exception ends the load with a message, and the steps already done stay in place.
         Try
             Dim pGeoFeatureLayer As IGeoFeatureLayer
             Dim pFeatureLayer As IFeatureLayer
@@ -229,6 +229,7 @@ Partial Public Class JBNT_Map
             SetTF(pPolygon)
             Getxy4(pPolygon)
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
         End Try
     End Sub
 
@@ -256,6 +257,7 @@ Partial Public Class JBNT_Map
             pMapFrame.MapBounds = pEnvelope
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
         End Try
     End Sub
 
