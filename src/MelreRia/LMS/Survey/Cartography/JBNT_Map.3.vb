@@ -242,6 +242,8 @@ Partial Public Class JBNT_Map
         ' The parameter order is l1, l2, b1, b2, so the longitudes go to minx/maxx and the
         ' latitudes to miny/maxy.
         calcBndByTFH(strTHFMXD, minx, maxx, miny, maxy)
+        ' A readable sheet number always gives a width of 1/16 degree; equal bounds mean it could not be parsed.
+        If maxx = minx Then Exit Sub
         Dim pAngleFormat As IAngleFormat = New AngleFormat
         Dim pNumberFormat As INumberFormat = pAngleFormat
         With pAngleFormat
