@@ -353,6 +353,7 @@ Partial Public Class JBNT_Map
         pEle.QueryBounds(CType(pPageLayOutCtl.ActiveView.ScreenDisplay, IDisplay), pEnv3)
         '小注记
         Font = New StdFont
+        Font.Name = "黑体"
         Font.Bold = False
         pText = New TextElement
         pTextSymbol = New TextSymbol
