@@ -81,8 +81,8 @@ Partial Public Class JBNT_Map
     End Function
     Public Sub AddLTK()
 
-        ' Exceptions are swallowed without a message, and elements added before a failure stay in
-        ' the graphics container.
+        ' On an exception the message is shown; the four lines are added only after every step
+        ' that can fail.
         Try
             Dim collect1 As IPointCollection = New Polyline
             Dim collect2 As IPointCollection = New Polyline
@@ -185,6 +185,7 @@ Partial Public Class JBNT_Map
 
             Return
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, "提示")
 
         End Try
 
