@@ -16,7 +16,7 @@ Partial Public Class JBNT_Map
         Dim pworkspace_f As IFeatureWorkspace
         Dim pfeaturclass As IFeatureClass
         Dim pfeature As IFeature
-        Dim pGeo As IPoint
+        Dim pGeo As IGeometry
         p = pPolygonTK
         pworkspace_f = pWorkspace
         Dim pline1 As IPointCollection = New Polyline
@@ -101,7 +101,7 @@ Partial Public Class JBNT_Map
                     ' 10 gets a label.
                     ppoint2.PutCoords(ppoint1.X - (i - 1), ppoint1.Y + 0.2)
                     TextElement = New TextElement
-                    If i = 0 Then
+                    If i = 1 Then
                         TextElement.Text = temp & "m"
                     ElseIf i = 11 Then
                         TextElement.Text = "m" & temp
@@ -241,6 +241,7 @@ Partial Public Class JBNT_Map
             pQueryFilter.WhereClause = String.Format("ObjectID={0}", FID_ZJX)
             pftr = pFeatureClass1.Search(pQueryFilter, False)
             pFeature = pftr.NextFeature
+            System.Runtime.InteropServices.Marshal.ReleaseComObject(pftr)
             If Not pFeature Is Nothing Then
 
                 Dim pPointCollection As IPointCollection
@@ -265,14 +266,14 @@ Partial Public Class JBNT_Map
                 If (Math.Abs(pPointCollection.Point(pPointCollection.PointCount - 1).X - pmultipoint.Envelope.XMin) < 0.1) And (Math.Abs(pPointCollection.Point(pPointCollection.PointCount - 1).Y - pmultipoint.Envelope.YMin) < 0.1) Then
                     pendPoint = pPointCollection.Point(pPointCollection.PointCount - 1)
                     psecondPoint = pPointCollection.Point(pPointCollection.PointCount - 2)
-                    pPoint = pltopage(psecondPoint)
+                    pPoint = pltopage(pendPoint)
                 End If
                 Dim xlength, ylength, Xchaju, ychaju As Double
                 xlength = psecondPoint.X - pendPoint.X
                 ylength = psecondPoint.Y - pendPoint.Y
                 Xchaju = Math.Abs(psecondPoint.X - pendPoint.X)
                 ychaju = Math.Abs(psecondPoint.Y - pendPoint.Y)
-                Dim type As Integer
+                Dim type As Integer = 0
                 ' Types 1-4 are for a mostly vertical line (|dy| > |dx|) going up or down, near
                 ' the X of pointnw or pointne. Types 5-8 are for a mostly horizontal line going
                 ' right or left, near the Y of pointne or pointse. The tolerance of 10 applies to
@@ -418,12 +419,12 @@ Partial Public Class JBNT_Map
         End Try
     End Function
     Public Sub produce_zdj()
+        Dim pFeatureCursorin As IFeatureCursor = Nothing, pFeatureCursorout As IFeatureCursor = Nothing
         Try
             Dim ZDJloc As String = String.Empty
             Dim ZDJRight As String
             Dim ZDJleft As String
             Dim pfcin, pfcout As IFeatureClass
-            Dim pFeatureCursorin, pFeatureCursorout As IFeatureCursor
             Dim pFeatin, pFeatout As IFeature
             Dim FeatureOutName As String
             Dim FeatureInName As String
@@ -456,12 +457,16 @@ Partial Public Class JBNT_Map
                 If pFeatin.Value(pFeatin.Fields.FindField("RIGHT_QSDWDM")) <> pFeatin.Value(pFeatin.Fields.FindField("RIGHT_ZLDWDM")) And pFeatin.Value(pFeatin.Fields.FindField("LEFT_QSDWDM")) <> pFeatin.Value(pFeatin.Fields.FindField("LEFT_ZLDWDM")) Then
                     FeatureOutName = pFeatin.Value(pFeatin.Fields.FindField("RIGHT_QSDWDM"))
                     ZLDWDM = pFeatin.Value(pFeatin.Fields.FindField("RIGHT_ZLDWDM"))
-                    ' A vbNullString from GetStrXZQJB makes this Substring throw. The outer Catch
-                    ' then ends the loop, and the rows not yet reached get no ZDJ written.
-                    ZDJRight = Convert.ToDouble(GetStrXZQJB(FeatureOutName, ZLDWDM).Substring(1, 1))
+                    ' A side whose codes match in the first 12 characters gives vbNullString, and
+                    ' then the other side's level is used for both.
+                    Dim strRight As String = GetStrXZQJB(FeatureOutName, ZLDWDM)
                     FeatureOutName = pFeatin.Value(pFeatin.Fields.FindField("LEFT_QSDWDM"))
                     ZLDWDM = pFeatin.Value(pFeatin.Fields.FindField("LEFT_ZLDWDM"))
-                    ZDJleft = Convert.ToDouble(GetStrXZQJB(FeatureOutName, ZLDWDM).Substring(1, 1))
+                    Dim strLeft As String = GetStrXZQJB(FeatureOutName, ZLDWDM)
+                    If strRight Is Nothing Then strRight = strLeft
+                    If strLeft Is Nothing Then strLeft = strRight
+                    ZDJRight = Convert.ToDouble(strRight.Substring(1, 1))
+                    ZDJleft = Convert.ToDouble(strLeft.Substring(1, 1))
                     If ZDJRight > ZDJleft Then
                         ZDJloc = ZDJleft
                     Else
@@ -514,6 +519,9 @@ Partial Public Class JBNT_Map
             pfcin = Nothing
         Catch ex As Exception
 
+        Finally
+            If Not pFeatureCursorout Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursorout)
+            If Not pFeatureCursorin Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursorin)
         End Try
 
     End Sub
