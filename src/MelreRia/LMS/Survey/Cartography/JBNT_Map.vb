@@ -84,15 +84,15 @@ Partial Public Class JBNT_Map
     End Sub
 
     Public Sub SetSymbolFD()
+        Dim pFeatureCursor As ESRI.ArcGIS.Geodatabase.IFeatureCursor = Nothing
+        Dim pFeatureCursor_JZX As ESRI.ArcGIS.Geodatabase.IFeatureCursor = Nothing
         Try
             Dim pFeatureBuffer As ESRI.ArcGIS.Geodatabase.IFeatureBuffer
             Dim pFeature As ESRI.ArcGIS.Geodatabase.IFeature
-            Dim pFeatureCursor As ESRI.ArcGIS.Geodatabase.IFeatureCursor
             Dim pFeatureClass_JZX_ZD As ESRI.ArcGIS.Geodatabase.IFeatureClass
             Dim pFeatureClass_XZQJX As ESRI.ArcGIS.Geodatabase.IFeatureClass
             Dim pFeatureClass_JZXOut As ESRI.ArcGIS.Geodatabase.IFeatureClass
             Dim pFeature_JZX As ESRI.ArcGIS.Geodatabase.IFeature
-            Dim pFeatureCursor_JZX As ESRI.ArcGIS.Geodatabase.IFeatureCursor
             Dim pFeatureCursor_Del As ESRI.ArcGIS.Geodatabase.IFeatureCursor
             Dim pQueryFilter As ESRI.ArcGIS.Geodatabase.IQueryFilter
             Dim strQSDWDM, strZLDWDM As String
@@ -183,10 +183,21 @@ Partial Public Class JBNT_Map
             End While
 
             System.Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursor)
+            pFeatureCursor = Nothing
             System.Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursor_JZX)
+            pFeatureCursor_JZX = Nothing
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, "提示")
+        Finally
+            If Not pFeatureCursor Is Nothing Then
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursor)
+                pFeatureCursor = Nothing
+            End If
+            If Not pFeatureCursor_JZX Is Nothing Then
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursor_JZX)
+                pFeatureCursor_JZX = Nothing
+            End If
         End Try
     End Sub
 
@@ -293,7 +304,7 @@ Partial Public Class JBNT_Map
                 DissoveDLTB_SY()
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Information, "提示")
         End Try
 
 
@@ -317,10 +328,10 @@ Partial Public Class JBNT_Map
 
 
     Private Sub TransJZXtoDLJ()
+        Dim pFeatureCursor As ESRI.ArcGIS.Geodatabase.IFeatureCursor = Nothing
         Try
             Dim pFeautureClass As ESRI.ArcGIS.Geodatabase.IFeatureClass
             Dim pQueryFilter As ESRI.ArcGIS.Geodatabase.IQueryFilter
-            Dim pFeatureCursor As ESRI.ArcGIS.Geodatabase.IFeatureCursor
             Dim pFeature As ESRI.ArcGIS.Geodatabase.IFeature
             Dim pFeatureWorkspace As ESRI.ArcGIS.Geodatabase.IFeatureWorkspace
 
@@ -342,7 +353,12 @@ Partial Public Class JBNT_Map
             System.Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursor)
             pFeatureCursor = Nothing
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Information, "提示")
+        Finally
+            If Not pFeatureCursor Is Nothing Then
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursor)
+                pFeatureCursor = Nothing
+            End If
         End Try
     End Sub
 
@@ -366,11 +382,11 @@ Partial Public Class JBNT_Map
     End Sub
     
     Public Sub prodecueGZJ_JBNT()
+        Dim pFeatureCursorUpdate As ESRI.ArcGIS.Geodatabase.IFeatureCursor = Nothing
         Try
             Dim pConstructPoint As ESRI.ArcGIS.Geometry.IConstructPoint
             Dim pPoint As ESRI.ArcGIS.Geometry.IPoint = New ESRI.ArcGIS.Geometry.Point
             pConstructPoint = Nothing
-            Dim pFeatureCursorUpdate As ESRI.ArcGIS.Geodatabase.IFeatureCursor
             Dim pFeatureClass As ESRI.ArcGIS.Geodatabase.IFeatureClass
             Dim pFeatureClass_Dltb_SY As ESRI.ArcGIS.Geodatabase.IFeatureClass
             Dim pFeature As ESRI.ArcGIS.Geodatabase.IFeature
@@ -447,7 +463,9 @@ Partial Public Class JBNT_Map
                 pFeature = pFeatureCursorUpdate.NextFeature()
             End While
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursorJBNT)
+            If Not pFeatureCursorJBNT Is Nothing Then
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursorJBNT)
+            End If
             pFeatureCursorJBNT = Nothing
             System.Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureClass)
             pFeatureClass = Nothing
@@ -456,6 +474,11 @@ Partial Public Class JBNT_Map
 
         Catch ex As Exception
 
+        Finally
+            If Not pFeatureCursorUpdate Is Nothing Then
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursorUpdate)
+                pFeatureCursorUpdate = Nothing
+            End If
         End Try
 
     End Sub
