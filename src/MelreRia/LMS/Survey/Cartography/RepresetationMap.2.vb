@@ -155,7 +155,7 @@ Partial Public Class RepresetationMap
             pMapFrame.MapBounds = pEnv
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Information, "提示")
         End Try
 
     End Sub
