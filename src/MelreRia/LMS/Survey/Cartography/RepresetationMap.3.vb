@@ -160,7 +160,7 @@ Partial Public Class RepresetationMap
 
     ''' <summary>
     ''' Draws the four sheet edges clipped to the polygon from getPolygon and stores the four
-    ''' corners. Any exception ends the routine silently; elements already added and corners already
+    ''' corners. Any exception is passed on to the caller; elements already added and corners already
     ''' set stay in place.
     ''' </summary>
     Public Sub AddLTK()
@@ -256,6 +256,7 @@ Partial Public Class RepresetationMap
             pElement4.Geometry = polylinetemp4
             pGraphicsCon.AddElement(pElement4, 2)
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
