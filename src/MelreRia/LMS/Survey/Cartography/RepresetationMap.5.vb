@@ -300,6 +300,7 @@ Namespace MelreRia.LMS.Survey.Cartography
 
             pFont = New stdole.StdFontClass
             pFont.Bold = False
+            pFont.Name = "黑体"
             pTextElement = New TextElement
             pTextSymbol = New TextSymbol
             pTextSymbol.HorizontalAlignment = esriTextHorizontalAlignment.esriTHARight
