@@ -281,11 +281,12 @@ Partial Public Class RepresetationMap
         psf.Geometry = plline
         pPolygon.SpatialReference = pSR
         pFClass = pFWorkspace.OpenFeatureClass("XZQJX_result")
-        pFCursor = pFClass.Search(plline, False)
+        pFCursor = pFClass.Search(psf, False)
         pFeature = pFCursor.NextFeature
         pTop = plline
         While Not (pFeature Is Nothing)
             ppoint = pTop.Intersect(pFeature.Shape, esriGeometryDimension.esriGeometry0Dimension)
+            pFeature = pFCursor.NextFeature
 
         End While
     End Sub
@@ -609,6 +610,7 @@ Partial Public Class RepresetationMap
                 End If
                 CreateText(pTextPolyline, 10, pBPoint, i)
             End If
+            System.Runtime.InteropServices.Marshal.ReleaseComObject(pCursortosearch)
 
             ppnttoadd = pCursortoadd.NextFeature
 
