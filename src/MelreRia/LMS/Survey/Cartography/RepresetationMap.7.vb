@@ -128,12 +128,12 @@ Namespace MelreRia.LMS.Survey.Cartography
 
         '在界定时行政等级根据相邻数据单元的四级地类编码，属性取编码第一不为零的数值，作为相邻两行政区域间的等级编码，即乡级界6，
         Public Sub produce_zdj()
+            Dim gzjzdjC, gzjdisC As IFeatureCursor
             Try
                 Dim rightZdj, leftZdj As String
                 Dim jxlx As String
                 Dim zdj As String = String.Empty
                 Dim gzjzdj, gzjdis As IFeatureClass
-                Dim gzjzdjC, gzjdisC As IFeatureCursor
                 Dim gzjzdjF, gzjdisF As IFeature
                 Dim pWorkspace As IFeatureWorkspace = pWorkSpaceOut
                 gzjzdj = pWorkspace.OpenFeatureClass("GZJ_ZDJ")
@@ -143,8 +143,8 @@ Namespace MelreRia.LMS.Survey.Cartography
                 Dim pquery1 As IQueryFilter = New QueryFilterClass()
                 Dim pquery2 As IQueryFilter = New QueryFilterClass()
                 ' mid() is 1-based, so mid([LineType],2,1) is the second character. Only the first
-                ' 12 characters of each code are compared here, while the tests inside the loop
-                ' compare the full values.
+                ' 12 characters of each code are compared here, and the tests inside the loop
+                ' compare the same characters.
                 pquery1.WhereClause = "(mid([RIGHT_QSDWDM],1,12) <>mid( [RIGHT_ZLDWDM] ,1,12) OR mid( [LEFT_QSDWDM] ,1,12) <>mid( [LEFT_ZLDWDM] ,1,12)) AND mid( [LineType] ,2,1)=1"
                 ' The cursor recycles its feature object, so every value from gzjzdjF must be read
                 ' before NextFeature is called.
@@ -157,7 +157,7 @@ Namespace MelreRia.LMS.Survey.Cartography
                     dicode = gzjzdjF.Value(index_rule)
 
                     '左边和右边的行政等级不一样
-                    If gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_QSDWDM")) <> gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_ZLDWDM")) And gzjzdjF.Value(gzjzdjF.Fields.FindField("LEFT_QSDWDM")) <> gzjzdjF.Value(gzjzdjF.Fields.FindField("LEFT_ZLDWDM")) Then
+                    If GetStrXZQJB(gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_QSDWDM")), gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_ZLDWDM"))) IsNot Nothing And GetStrXZQJB(gzjzdjF.Value(gzjzdjF.Fields.FindField("LEFT_QSDWDM")), gzjzdjF.Value(gzjzdjF.Fields.FindField("LEFT_ZLDWDM"))) IsNot Nothing Then
                         Dim qsdm As String = gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_QSDWDM"))
                         Dim zldm As String = gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_ZLDWDM"))
                         ' Takes the second character of the level code, so "630200" gives "3" and
@@ -174,11 +174,11 @@ Namespace MelreRia.LMS.Survey.Cartography
                         Else
                             zdj = rightZdj
                         End If
-                    ElseIf (gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_QSDWDM")) <> gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_ZLDWDM"))) Then
+                    ElseIf (GetStrXZQJB(gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_QSDWDM")), gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_ZLDWDM"))) IsNot Nothing) Then
                         Dim qsdm As String = gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_QSDWDM"))
                         Dim zldm As String = gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_ZLDWDM"))
                         zdj = CStr(Convert.ToDouble(GetStrXZQJB(qsdm, zldm).Substring(1, 1)))
-                    ElseIf (gzjzdjF.Value(gzjzdjF.Fields.FindField("LEFT_QSDWDM")) <> gzjzdjF.Value(gzjzdjF.Fields.FindField("LEFT_ZLDWDM"))) Then
+                    ElseIf (GetStrXZQJB(gzjzdjF.Value(gzjzdjF.Fields.FindField("LEFT_QSDWDM")), gzjzdjF.Value(gzjzdjF.Fields.FindField("LEFT_ZLDWDM"))) IsNot Nothing) Then
                         Dim qsdm As String = gzjzdjF.Value(gzjzdjF.Fields.FindField("LEFT_QSDWDM"))
                         Dim zldm As String = gzjzdjF.Value(gzjzdjF.Fields.FindField("LEFT_ZLDWDM"))
                         zdj = CStr(Convert.ToDouble(GetStrXZQJB(qsdm, zldm).Substring(1, 1)))
@@ -215,6 +215,10 @@ Namespace MelreRia.LMS.Survey.Cartography
                 System.Runtime.InteropServices.Marshal.ReleaseComObject(gzjdis)
                 gzjdis = Nothing
             Catch ex As Exception
+                Throw
+            Finally
+                If gzjdisC IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(gzjdisC)
+                If gzjzdjC IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(gzjzdjC)
             End Try
         End Sub
         Public Sub deal_with_syx()
@@ -234,6 +238,7 @@ Namespace MelreRia.LMS.Survey.Cartography
             ' value on at least one side.
             querySyx.WhereClause = "mid( [LineType] ,2,1)=1and( [LEFT_DLTB_SY] <> 0 or [RIGHT_DLTB_SY] <>0)"
             gzjSyxC = gzjsyx.Search(querySyx, True)
+            Try
             gzjSyxF = gzjSyxC.NextFeature
             Dim cambine As Char
             Dim leftDlbm As String
@@ -279,6 +284,10 @@ Namespace MelreRia.LMS.Survey.Cartography
             gzjSyxC = Nothing
             System.Runtime.InteropServices.Marshal.ReleaseComObject(gzjDis)
             gzjDis = Nothing
+            Finally
+                If gzjDisC IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(gzjDisC)
+                If gzjSyxC IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(gzjSyxC)
+            End Try
         End Sub
         Private Sub caculateSymbol()
             '根据国土发[2009]87号附件4：土地开发整理标准图式 界址线表示方法见附件例(6)-界址线表示方法示例
