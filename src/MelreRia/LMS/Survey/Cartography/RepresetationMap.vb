@@ -132,6 +132,8 @@ Namespace MelreRia.LMS.Survey.Cartography
                     ' deleted from JZX stay that way.
                     If IsDBNull(pFeAdd.Value(pFeAdd.Fields.FindField("QSDWDM"))) Or IsDBNull(pFeAdd.Value(pFeAdd.Fields.FindField("ZLDWDM"))) Then
                         MsgBox("权属单位代码有空值，不能完成出图", MsgBoxStyle.Information, "提示")
+                        Marshal.ReleaseComObject(pFeatureCursorFC2)
+                        Marshal.ReleaseComObject(pFeatureCursorAdd1)
                         Return
                     End If
                     QSDWDM = pFeAdd.Value(pFeAdd.Fields.FindField("QSDWDM"))
@@ -465,7 +467,10 @@ Namespace MelreRia.LMS.Survey.Cartography
                 pFeature = pFC.NextFeature
                 ' Only the first frame feature is used; with none, TFSY_Line stays empty and the
                 ' later intersections with it yield nothing.
-                If pFeature Is Nothing Then Return
+                If pFeature Is Nothing Then
+                    Marshal.ReleaseComObject(pFC)
+                    Return
+                End If
                 ' ShapeCopy keeps the stored frame geometry untouched.
                 pPolygon = pFeature.ShapeCopy
                 pPolyLine = CType(pPolygon, ITopologicalOperator).Boundary
@@ -483,7 +488,7 @@ Namespace MelreRia.LMS.Survey.Cartography
                 Marshal.ReleaseComObject(pFC)
                 pFC = Nothing
             Catch ex As Exception
-
+                Throw
             End Try
         End Sub
 
