@@ -811,9 +811,9 @@ Public Class Coordinate
                     MessageBox.Show(My.Resources.Messages.MustNumeric, My.Resources.Messages.Coordinates, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                     Return False
                 End If
-                ' CInt rounds fractional text, so "45.6" is checked here and converted later as
-                ' 46. The minutes are read with CDbl and keep their fraction.
-                If (CInt(DMMtxtLongitudeDeg.Text) < 0) Or (CInt(DMMtxtLongitudeDeg.Text) > 180) Then
+                ' Degrees must be whole, so "45.6" is refused rather than converted as 46. The
+                ' minutes are read with CDbl and keep their fraction.
+                If (CDbl(DMMtxtLongitudeDeg.Text) < 0) Or (CDbl(DMMtxtLongitudeDeg.Text) <> System.Math.Floor(CDbl(DMMtxtLongitudeDeg.Text))) Or (CDbl(DMMtxtLongitudeDeg.Text) + CDbl(DMMtxtLongitudeMin.Text) / 60 > 180) Then
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "180"), My.Resources.Messages.Coordinates, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                     Return False
                 End If
@@ -823,7 +823,7 @@ Public Class Coordinate
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "<60"), My.Resources.Messages.Coordinates, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                     Return False
                 End If
-                If (CInt(DMMtxtLatitudeDeg.Text) < 0) Or (CInt(DMMtxtLatitudeDeg.Text) > 90) Then
+                If (CDbl(DMMtxtLatitudeDeg.Text) < 0) Or (CDbl(DMMtxtLatitudeDeg.Text) <> System.Math.Floor(CDbl(DMMtxtLatitudeDeg.Text))) Or (CDbl(DMMtxtLatitudeDeg.Text) + CDbl(DMMtxtLatitudeMin.Text) / 60 > 90) Then
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "90"), My.Resources.Messages.Coordinates, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                     Return False
                 End If
@@ -853,13 +853,13 @@ Public Class Coordinate
                     MessageBox.Show(My.Resources.Messages.MustNumeric, My.Resources.Messages.Coordinates, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                     Return False
                 End If
-                If (CInt(DMStxtLongitudeDeg.Text) < 0) Or (CInt(DMStxtLongitudeDeg.Text) > 180) Then
+                If (CInt(DMStxtLongitudeDeg.Text) < 0) Or (CInt(DMStxtLongitudeDeg.Text) + CDbl(DMStxtLongitudeMin.Text) / 60 + CDbl(DMStxtLongitudeSec.Text) / 3600 > 180) Then
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "180"), My.Resources.Messages.Coordinates, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                     Return False
                 End If
                 ' DMS minutes are whole, 0 to 59, while the seconds may be fractional up to but
                 ' excluding 60.
-                If (CInt(DMStxtLongitudeMin.Text) < 0) Or (CInt(DMStxtLongitudeMin.Text) > 59) Then
+                If (CDbl(DMStxtLongitudeMin.Text) < 0) Or (CDbl(DMStxtLongitudeMin.Text) > 59) Or (CDbl(DMStxtLongitudeMin.Text) <> System.Math.Floor(CDbl(DMStxtLongitudeMin.Text))) Then
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "59"), My.Resources.Messages.Coordinates, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                     Return False
                 End If
@@ -867,11 +867,11 @@ Public Class Coordinate
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "<60"), My.Resources.Messages.Coordinates, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                     Return False
                 End If
-                If (CInt(DMStxtLatitudeDeg.Text) < 0) Or (CInt(DMStxtLatitudeDeg.Text) > 90) Then
+                If (CInt(DMStxtLatitudeDeg.Text) < 0) Or (CInt(DMStxtLatitudeDeg.Text) + CDbl(DMStxtLatitudeMin.Text) / 60 + CDbl(DMStxtLatitudeSec.Text) / 3600 > 90) Then
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "90"), My.Resources.Messages.Coordinates, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                     Return False
                 End If
-                If (CInt(DMStxtLatitudeMin.Text) < 0) Or (CInt(DMStxtLatitudeMin.Text) > 59) Then
+                If (CDbl(DMStxtLatitudeMin.Text) < 0) Or (CDbl(DMStxtLatitudeMin.Text) > 59) Or (CDbl(DMStxtLatitudeMin.Text) <> System.Math.Floor(CDbl(DMStxtLatitudeMin.Text))) Then
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "59"), My.Resources.Messages.Coordinates, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                     Return False
                 End If

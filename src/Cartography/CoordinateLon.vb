@@ -343,9 +343,9 @@ Public Class CoordinateLon
                     MessageBox.Show(My.Resources.Messages.MustNumeric, My.Resources.Messages.Coordinates, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                     Return False
                 End If
-                ' CInt rounds a fractional entry instead of rejecting it, so 12.7 is taken as 13.
+                ' Degrees must be whole, so 12.7 is refused rather than taken as 13.
                 ' IsNumeric and CDbl parse with the current culture.
-                If CInt(DMMtxtLongitudeDeg.Text) < 0 Or CInt(DMMtxtLongitudeDeg.Text) > 180 Then
+                If CDbl(DMMtxtLongitudeDeg.Text) < 0 Or CDbl(DMMtxtLongitudeDeg.Text) <> System.Math.Floor(CDbl(DMMtxtLongitudeDeg.Text)) Or CDbl(DMMtxtLongitudeDeg.Text) > 180 Then
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "180"), My.Resources.Messages.Coordinates, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                     Return False
                 End If
@@ -384,7 +384,7 @@ Public Class CoordinateLon
                 End If
                 ' In DMS the minutes are whole numbers from 0 to 59, and the fraction belongs in
                 ' the seconds.
-                If CInt(DMStxtLongitudeMin.Text) < 0 Or CInt(DMStxtLongitudeMin.Text) > 59 Then
+                If CDbl(DMStxtLongitudeMin.Text) < 0 Or CDbl(DMStxtLongitudeMin.Text) > 59 Or CDbl(DMStxtLongitudeMin.Text) <> System.Math.Floor(CDbl(DMStxtLongitudeMin.Text)) Then
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "59"), My.Resources.Messages.Coordinates, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                     Return False
                 End If
