@@ -272,13 +272,12 @@ Public Module FunctionsGpx
         ' Get all waypoint numbers
         n% = -1
         For i% = 0 To gpx.wptCollection.Count - 1
-            If IsNumeric(gpx.wptCollection(i%).name) Then
+            If IsNumeric(gpx.wptCollection(i%).name) AndAlso Math.Abs(CDbl(gpx.wptCollection(i%).name)) <= Integer.MaxValue Then
                 n% += 1
                 ReDim Preserve wptNums$(n%)
                 ' Zero-padding to 20 digits makes the string sort follow numeric order for
                 ' non-negative values. For example, 9 and 10 become ...09 and ...10, whereas
-                ' unpadded "10" sorts before "9". A numeric name outside Integer range makes CInt
-                ' throw.
+                ' unpadded "10" sorts before "9". A numeric name outside Integer range is skipped.
                 wptNums$(n%) = Format(CInt(gpx.wptCollection(i%).name), "00000000000000000000")
             End If
         Next i%
@@ -286,7 +285,7 @@ Public Module FunctionsGpx
         ' Check route-point numbers
         For i% = 0 To gpx.rteCollection.Count - 1
             For j% = 0 To gpx.rteCollection(i%).rteptCollection.Count - 1
-                If IsNumeric(gpx.rteCollection(i%).rteptCollection(j%).name) Then
+                If IsNumeric(gpx.rteCollection(i%).rteptCollection(j%).name) AndAlso Math.Abs(CDbl(gpx.rteCollection(i%).rteptCollection(j%).name)) <= Integer.MaxValue Then
                     n% += 1
                     ReDim Preserve wptNums$(n%)
                     wptNums$(n%) = Format(CInt(gpx.rteCollection(i%).rteptCollection(j%).name), "00000000000000000000")
@@ -329,7 +328,7 @@ Public Module FunctionsGpx
         ' Get all route numbers
         n% = -1
         For i% = 0 To gpx.rteCollection.Count - 1
-            If IsNumeric(gpx.rteCollection(i%).name) Then
+            If IsNumeric(gpx.rteCollection(i%).name) AndAlso Math.Abs(CDbl(gpx.rteCollection(i%).name)) <= Integer.MaxValue Then
                 n% += 1
                 ReDim Preserve rteNums$(n%)
                 rteNums$(n%) = Format(CInt(gpx.rteCollection(i%).name), "00000000000000000000")
@@ -346,7 +345,7 @@ Public Module FunctionsGpx
         Dim num% = 1
         For i% = 0 To rteNums.Length - 1
             If CInt(rteNums(i%)) > num% Then Exit For
-            num% = CInt(rteNums(i%)) + 1
+            num% = Math.Max(num%, CInt(rteNums(i%)) + 1)
         Next i%
 
         Return num%
@@ -368,7 +367,7 @@ Public Module FunctionsGpx
         ' Get all track numbers
         n% = -1
         For i% = 0 To gpx.trkCollection.Count - 1
-            If IsNumeric(gpx.trkCollection(i%).name) Then
+            If IsNumeric(gpx.trkCollection(i%).name) AndAlso Math.Abs(CDbl(gpx.trkCollection(i%).name)) <= Integer.MaxValue Then
                 n% += 1
                 ReDim Preserve trkNums$(n%)
                 trkNums$(n%) = Format(CInt(gpx.trkCollection(i%).name), "00000000000000000000")
@@ -385,7 +384,7 @@ Public Module FunctionsGpx
         Dim num% = 1
         For i% = 0 To trkNums.Length - 1
             If CInt(trkNums(i%)) > num% Then Exit For
-            num% = CInt(trkNums(i%)) + 1
+            num% = Math.Max(num%, CInt(trkNums(i%)) + 1)
         Next i%
 
         Return num%
