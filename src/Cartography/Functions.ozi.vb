@@ -72,6 +72,7 @@ Public Module FunctionsOzi
       ' Encoding.Default is the system ANSI code page. WriteFile uses the same encoding, so names
       ' round-trip on the same machine.
       Dim sr As New StreamReader(New StreamReader(fs).BaseStream, System.Text.Encoding.Default)
+      Try
       Dim Counter As Integer
       Dim Counter2 As Integer
       Dim riga As String
@@ -229,10 +230,12 @@ Public Module FunctionsOzi
       ' the mapped name.
       ImpostaProiezioni()
 
+      Finally
       sr.Close()
       fs.Close()
       sr.Dispose()
       fs.Dispose()
+      End Try
     End Sub
 
     ''' <summary>

@@ -73,6 +73,7 @@ Public Module FunctionsGpsTuner
             Dim myFileStream As New FileStream(FileGpsTuner, FileMode.Open, FileAccess.Read)
             ' The file text is decoded with Encoding.Default, the system ANSI code page.
             Dim myStreamReader As New StreamReader(New StreamReader(myFileStream).BaseStream, System.Text.Encoding.Default)
+            Try
 
             ' Predispone le variabili necessarie alla lettura del file
             Dim iGpsTunerGrefPnt As Integer
@@ -138,8 +139,10 @@ Public Module FunctionsGpsTuner
                         End If
                 End Select
             End While
+            Finally
             myStreamReader.Close()
             myFileStream.Close()
+            End Try
 
         End Sub
 
