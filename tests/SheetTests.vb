@@ -127,8 +127,8 @@ Public Class SheetTests
         Dim bar = page.Elements.Single(Function(e) e.Kind = "LineElement" AndAlso Math.Abs(e.XMax - e.XMin - 10) < 0.001)
         Assert.Equal(middle - 5, bar.XMin, 2)
         Assert.Equal(frame.YMin - 3.2, bar.YMin, 2)
-        ' 1 cm is 100 m: 0 stands 2 cm from the left end, 800 at the right end.
-        For Each label In {New Object() {"0", 2}, New Object() {"200", 4}, New Object() {"800", 10}, New Object() {"100", 1}, New Object() {"m200", 0}}
+        ' 1 cm is 100 m: 0 stands 2 cm from the left end, 800m at the right end.
+        For Each label In {New Object() {"0", 2}, New Object() {"200", 4}, New Object() {"800m", 10}, New Object() {"100", 1}, New Object() {"m200", 0}}
             Assert.Equal(bar.XMin + CInt(label(1)), page.Elements.Single(Function(e) e.Text = CStr(label(0))).XMin, 2)
         Next
     End Sub

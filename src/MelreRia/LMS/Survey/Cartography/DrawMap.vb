@@ -2292,7 +2292,7 @@ doloop:         pfeature = pCurosr.NextFeature()
             If bk Mod 2 = 1 Then
                 pNewPoint.PutCoords(pPoint.X - (bk - 1), pPoint.Y + 0.2)
                 pTextElement = New TextElement
-                If bk = 0 Then
+                If bk = 1 Then
                     pTextElement.Text = CStr(intbk) & "m"
                 ElseIf bk = 11 Then
                     pTextElement.Text = "m" & CStr(intbk)
@@ -2481,6 +2481,7 @@ doloop:         pfeature = pCurosr.NextFeature()
             pQueryFilter.WhereClause = String.Format("ObjectID={0}", iobjectid)
             pFeatureCursor2 = pFeatureClass2.Search(pQueryFilter, False)
             pFeature2 = pFeatureCursor2.NextFeature() '连线点位置，连线点坐标和连线
+            System.Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursor2)
             If (pFeature2 Is Nothing) = False Then
                 pPolyLine = CType(pFeature2.ShapeCopy, IPolyline)
                 pPointCollection = CType(pPolyLine, IPointCollection)
@@ -2500,20 +2501,18 @@ doloop:         pfeature = pCurosr.NextFeature()
                 If System.Math.Abs(pPointCollection.Point(pPointCollection.PointCount - 1).X - pMultiPoint.Envelope.XMin) < 0.1 And System.Math.Abs(pPointCollection.Point(pPointCollection.PointCount - 1).Y - pMultiPoint.Envelope.YMin) < 0.1 Then
                     pPoint2 = pPointCollection.Point(pPointCollection.PointCount - 1)
                     pPoint3 = pPointCollection.Point(pPointCollection.PointCount - 2)
-                    pPoint1 = pltopage(pPoint3)
+                    pPoint1 = pltopage(pPoint2)
                 End If
                 Dim l2 As Double = pPoint3.X - pPoint2.X
                 Dim l3 As Double = pPoint3.Y - pPoint2.Y
                 Dim coorx, coory As Double
                 coorx = System.Math.Abs(pPoint3.X - pPoint2.X)
                 coory = System.Math.Abs(pPoint3.Y - pPoint2.Y)
-                Dim direct As Integer
+                Dim direct As Integer = 0
                 ' pPoint is in page centimetres, like the corner points, so 10 means within 10 cm
                 ' of that side. Mostly vertical lines get 1–4: upward (l3 > 0) or downward, near
                 ' the west or the east edge. Mostly horizontal lines get 5–8: eastward (l2 > 0) or
-                ' westward, near the north or the south edge. A Dim without an initializer inside
-                ' a loop is not reset, so when no case matches, direct keeps the previous pass's
-                ' value, or 0 on the first pass.
+                ' westward, near the north or the south edge. When no case matches, direct is 0.
                 If coory > coorx And l3 > 0 And System.Math.Abs(pPoint.X - pointnw.X) < 10 Then
                     direct = 1
                 ElseIf coory > coorx And l3 > 0 And System.Math.Abs(pPoint.X - pointne.X) < 10 Then
@@ -2684,14 +2683,17 @@ doloop:         pfeature = pCurosr.NextFeature()
                 If pGZJ_IdentityFeature.Value(pGZJ_IdentityFeature.Fields.FindField("RIGHT_QSDWDM")) <> pGZJ_IdentityFeature.Value(pGZJ_IdentityFeature.Fields.FindField("RIGHT_ZLDWDM")) And pGZJ_IdentityFeature.Value(pGZJ_IdentityFeature.Fields.FindField("LEFT_QSDWDM")) <> pGZJ_IdentityFeature.Value(pGZJ_IdentityFeature.Fields.FindField("LEFT_ZLDWDM")) Then
                     RIGHT_QSDWDM = CStr(pGZJ_IdentityFeature.Value(pGZJ_IdentityFeature.Fields.FindField("RIGHT_QSDWDM")))
                     RIGHT_ZLDWDM = CStr(pGZJ_IdentityFeature.Value(pGZJ_IdentityFeature.Fields.FindField("RIGHT_ZLDWDM")))
-                    ' The codes compared here must differ within their first 12 characters.
-                    ' Otherwise GetStrXZQJB returns Nothing, Substring throws, and the empty Catch
-                    ' ends the whole loop.
-                    stringtemp = CStr(Convert.ToDouble(Me.GetStrXZQJB(RIGHT_QSDWDM, RIGHT_ZLDWDM).Substring(1, 1)))
+                    ' A side whose codes match in the first 12 characters gives Nothing from
+                    ' GetStrXZQJB, and then the other side's level is used for both.
+                    stringtemp = Me.GetStrXZQJB(RIGHT_QSDWDM, RIGHT_ZLDWDM)
                     '右边的级别和左边进行比较
                     LEFT_QSDWDM = CStr(pGZJ_IdentityFeature.Value(pGZJ_IdentityFeature.Fields.FindField("LEFT_QSDWDM")))
                     LEFT_ZLDWDM = CStr(pGZJ_IdentityFeature.Value(pGZJ_IdentityFeature.Fields.FindField("LEFT_ZLDWDM")))
-                    stringtemp2 = CStr(Convert.ToDouble(Me.GetStrXZQJB(LEFT_QSDWDM, LEFT_ZLDWDM).Substring(1, 1)))
+                    stringtemp2 = Me.GetStrXZQJB(LEFT_QSDWDM, LEFT_ZLDWDM)
+                    If stringtemp Is Nothing Then stringtemp = stringtemp2
+                    If stringtemp2 Is Nothing Then stringtemp2 = stringtemp
+                    stringtemp = CStr(Convert.ToDouble(stringtemp.Substring(1, 1)))
+                    stringtemp2 = CStr(Convert.ToDouble(stringtemp2.Substring(1, 1)))
                     ' Single digits order the same as text and as numbers, so the smaller string
                     ' is the lower level digit.
                     If stringtemp > stringtemp2 Then

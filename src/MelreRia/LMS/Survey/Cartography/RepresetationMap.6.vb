@@ -356,7 +356,7 @@ Partial Public Class RepresetationMap
             If i Mod 2 = 1 Then
                 toPoint.PutCoords(fromPoint.X - (i - 1), fromPoint.Y + 0.2)
                 pTextEle = New TextElement
-                If i = 0 Then
+                If i = 1 Then
                     pTextEle.Text = pNumber & "m"
                 ElseIf i = 11 Then
                     pTextEle.Text = "m" & pNumber
@@ -578,7 +578,7 @@ Partial Public Class RepresetationMap
                 If (Math.Abs(pPCoundary.Point(pPCoundary.PointCount - 1).X - pMpoint.Envelope.XMin) < 0.1) And (Math.Abs(pPCoundary.Point(pPCoundary.PointCount - 1).Y - pMpoint.Envelope.YMin) < 0.1) Then
                     pLPoint = pPCoundary.Point(pPCoundary.PointCount - 1)
                     pRPoint = pPCoundary.Point(pPCoundary.PointCount - 2)
-                    pBPoint = pltopage(pRPoint)
+                    pBPoint = pltopage(pLPoint)
                 End If
                 ' Example: a first vertex at (0,0) and a second at (1,5) give dy > dx with dyy >
                 ' 0. The case is then 1 or 2, depending on whether the page point lies within 10
@@ -589,8 +589,8 @@ Partial Public Class RepresetationMap
                 Dim dy As Double = Math.Abs(pRPoint.Y - pLPoint.Y)
                 ' Steep lines (dy > dx) pick cases 1-4 by direction and by nearness to the west or
                 ' east corner X. Shallow lines pick cases 5-8 by direction and by nearness to the
-                ' north or south corner Y. When dy equals dx, or no edge is within 10, i keeps its
-                ' previous value, which is 0 before the first match.
+                ' north or south corner Y. When dy equals dx, or no edge is within 10, i is 0.
+                i = 0
                 If (dy > dx And dyy > 0 And Math.Abs(pPoint.X - pointnw.X) < 10) Then
                     i = 1
                 ElseIf (dy > dx And dyy > 0 And Math.Abs(pPoint.X - pointne.X) < 10) Then
