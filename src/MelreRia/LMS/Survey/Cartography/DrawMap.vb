@@ -979,6 +979,8 @@ doloop:         pfeature = pCurosr.NextFeature()
     Public Sub Draw4Text()
         Dim l1, l2, b1, b2 As Double
         calcBndByTFH(strTHFMXD, l1, l2, b1, b2)
+        ' A readable sheet number always gives a width of 1/16 degree; equal bounds mean it could not be parsed.
+        If l2 = l1 Then Exit Sub
         'l1,l2表示经度，b1,b2表示纬度
         Dim j1, jm1 As Long
         Dim bm1, bm2 As Long

@@ -27,6 +27,8 @@ Partial Public Class RepresetationMap
         Dim [TRY] As Double '右上角纬度TRY
         '将Topocell 的数据集名称传过来，计算出左下，右上的经纬度。
         calcBndByTFH(strTHFMXD, BLY, BLX, [TRY], TRX)
+        ' A readable sheet number always gives a width of 3.75 minutes; equal bounds mean it could not be parsed.
+        If BLX = BLY Then Exit Sub
         '四个梯形图框给标记的经纬度
         Dim SD As Long
         Dim SF As Long
