@@ -311,7 +311,7 @@ doloop:         pfeature = pCurosr.NextFeature()
     ''' <summary>
     ''' Builds TFSY_Line as the outline of the sheet polygon, so that XZQ can be intersected with
     ''' the sheet edge. Only the first TFSY feature is converted, and an empty TFSY leaves TFSY_Line
-    ''' empty. Any error is swallowed.
+    ''' empty. Any error is shown in a message box.
     ''' </summary>
     Private Sub CreateTFSY_Line()
         Try
@@ -355,6 +355,7 @@ doloop:         pfeature = pCurosr.NextFeature()
             System.Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursor)
             pFeatureCursor = Nothing
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, "提示")
         End Try
     End Sub
     ''' <summary>
@@ -486,8 +487,8 @@ doloop:         pfeature = pCurosr.NextFeature()
     ''' <summary>
     ''' strTCNames must list the output feature classes in the same order as the layers of the
     ''' template MXD, which is loaded from the application folder; layer i is repointed at name i. A
-    ''' list shorter than LayerCount throws, and the empty Catch then leaves the frame bounds and
-    ''' page size unset.
+    ''' list shorter than LayerCount throws, and the Catch shows the message and leaves the frame
+    ''' bounds and page size unset.
     ''' </summary>
     Public Sub LoadMXD(ByVal strTCNames As String, ByVal strMXDName As String)
         Try
@@ -533,6 +534,7 @@ doloop:         pfeature = pCurosr.NextFeature()
             SetTF(ppplygon)
             Getxy4(ppplygon)
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, "提示")
         End Try
 
     End Sub
@@ -558,6 +560,7 @@ doloop:         pfeature = pCurosr.NextFeature()
             pMapFrame.MapBounds = TFSYExtent
             pMapFrame.MapBounds = TFSYExtent
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, "提示")
         End Try
     End Sub
     ''' <summary>
@@ -1772,6 +1775,7 @@ doloop:         pfeature = pCurosr.NextFeature()
             pGraphicsCon.AddElement(pElement, 2)
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, "提示")
         End Try
     End Sub
     ''' <summary>
@@ -2652,7 +2656,7 @@ doloop:         pfeature = pCurosr.NextFeature()
     End Function
     ''' <summary>
     ''' Writes ZDJ on GZJ from the boundary level of each matching GZJ_Identity row, taking the
-    ''' smaller digit when both sides cross a boundary. Any error ends the run silently, and rows
+    ''' smaller digit when both sides cross a boundary. Any error ends the run with a message, and rows
     ''' already updated stay updated.
     ''' </summary>
     Public Sub produce_zdj()
@@ -2735,6 +2739,7 @@ doloop:         pfeature = pCurosr.NextFeature()
             System.Runtime.InteropServices.Marshal.ReleaseComObject(pGZJ_IdentityCursor)
             pGZJ_IdentityCursor = Nothing
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, "提示")
         End Try
     End Sub
 #End Region
