@@ -129,6 +129,8 @@ Public Class DrawMap
                 'csdwdm不为空
                 If IsDBNull(pfeature.Value(pfeature.Fields.FindField("QSDWDM"))) Or IsDBNull(pfeature.Value(pfeature.Fields.FindField("ZLDWDM"))) Then
                     MsgBox("权属单位代码有空值，不能完成出图", MsgBoxStyle.Information, "提示")
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(pCurosr)
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(pInsterCursor)
                     Exit Sub
                 Else
                     Dim Qsdwstring, Zldwstring As String
