@@ -175,8 +175,8 @@ Public Module PjLambertConformalConic
             Dim vRhoCent As Double
             vRhoCent = Datum.rMajor * vN * vT0 ^ vSinLatCent * Convert.ToDouble(Projection.scaleY)
             Dim vTheta As Double
-            ' Atan limits theta to (-π/2, π/2).
-            vTheta = System.Math.Atan(vX / (vRhoCent - vY))
+            ' Atan2 keeps the quadrant, so a cone angle beyond ±π/2 is recovered.
+            vTheta = System.Math.Atan2(System.Math.Sign(vSinLatCent) * vX, System.Math.Sign(vSinLatCent) * (vRhoCent - vY))
             Dim vRho As Double
             vRho = (vX ^ 2 + (vRhoCent - vY) ^ 2) ^ 0.5
 
