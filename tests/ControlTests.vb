@@ -111,6 +111,11 @@ Public Class ControlTests
                 Assert.NotEqual(Drawing.Color.Red.ToArgb, bmp.GetPixel(73, 30).ToArgb)
             End Using
         End Using
+        ' The hide marker given as north is brought into range instead of hanging the setter.
+        Using hidden As New Compass
+            Assert.True(Threading.Tasks.Task.Run(Sub() hidden.NorthValue = Single.MinValue).Wait(5000))
+            Assert.InRange(hidden.NorthValue, 0, 360)
+        End Using
     End Sub
 
     <Fact>

@@ -149,8 +149,11 @@ Border and Scale
 <GroundOverlay><name>Box</name><Icon><href>box.jpg</href></Icon>
 <LatLonBox><north>47</north><south>46.5</south><east>13</east><west>12.5</west><rotation>-3.5</rotation></LatLonBox>
 </GroundOverlay>
-<GroundOverlay><name>Quad</name><Icon><href>quad.jpg</href></Icon>
-<gx:LatLonQuad><coordinates>12.5,46.5 13,46.5,10 13,47 12.5,47</coordinates></gx:LatLonQuad>
+<GroundOverlay><!-- scanned sheet --><name>Quad</name><Icon><href>quad.jpg</href></Icon>
+<gx:LatLonQuad><coordinates>
+  12.5,46.5 13,46.5,10
+  13,47 12.5,47
+</coordinates></gx:LatLonQuad>
 </GroundOverlay>
 </Folder>
 </kml>"))

@@ -89,6 +89,22 @@ Public Class ProjectionTests
         Assert.Equal(44.8, RadToDeg(back.Latitude), 0.000001)
     End Sub
 
+    ' Across the antimeridian from the central meridian, with a cone angle beyond 90 degrees, and
+    ' off the meridian of a polar orthographic centre.
+    <Theory>
+    <InlineData("Lambert Conformal Conic", 179, 45, 0, 0, -179)>
+    <InlineData("Lambert Conformal Conic", 10, 45, 0, 0, 160)>
+    <InlineData("Lambert Conformal Conic 2SP", 179, 40, 35, 55, -179)>
+    <InlineData("Lambert Conformal Conic 2SP", 10, 40, 35, 55, 160)>
+    <InlineData("Orthographic", 0, 90, 0, 0, 30)>
+    Public Sub InverseUndoesForwardFarFromTheCentralMeridian(name As String, lon0 As Double, lat0 As Double, std1 As Double, std2 As Double, lon As Double)
+        Dim wgs84 = FunctionsMap.SetDatumDefault()
+        Dim p = Proj(name, lon0, lat0, 1, std1, std2)
+        Dim back = Geo(lon, 80).ProjectionForward(wgs84, p).ProjectionInverse(wgs84, p)
+        Assert.Equal(lon, RadToDeg(back.Longitude), 0.000001)
+        Assert.Equal(80, RadToDeg(back.Latitude), 0.000001)
+    End Sub
+
     <Fact>
     Public Sub AdjustProjParametersResetsUnusedAndDefaultsBonneCentre()
         Dim bonne As New XsdProjections.projectionType

@@ -16,7 +16,7 @@ Public Class TrackMakerTests
             w.Write(New Byte(6) {})                 ' wli .. ndatum
             w.Write(New Byte(27) {})                ' gradcolor .. nrtes: no waypoints, tracks or routes
             w.Write(New Byte(15) {})                ' chart bounds
-            w.Write(1)                              ' n_maps
+            w.Write(If(image Is Nothing, 0, 1))     ' n_maps
             w.Write(0)                              ' n_tk
             w.Write(New Byte(7) {})                 ' n_layes, iconnum
             w.Write(New Byte(3) {})                 ' rectangular, truegrid
@@ -29,7 +29,8 @@ Public Class TrackMakerTests
             w.Write(CShort(0)) : w.Write(0.0) : w.Write(0.0) : w.Write(0.0) : w.Write(0.0)
             w.Write(CShort(217)) : w.Write(6378137.0) : w.Write(1 / 298.257223563)
             w.Write(CShort(0)) : w.Write(CShort(0)) : w.Write(CShort(0))
-            ' one picture
+            ' one picture, or none
+            If image Is Nothing Then Return file
             Str(w, "map.jpg") : Str(w, "scanned sheet")
             w.Write(12.5F) : w.Write(47.0F) : w.Write(0.5F) : w.Write(0.5F)
             w.Write(image.Length)
@@ -52,6 +53,10 @@ Public Class TrackMakerTests
         Assert.Equal("map.jpg", gtm.Images(0).name_map)
         Assert.Equal(12.5F, gtm.Images(0).gposx)
         Assert.Equal(image, gtm.ImagesBytes(0).ImageContents)
+        ' Without a picture the UTM grid keeps the origin read from the file.
+        Dim bare As New FunctionsTrackMaker.TrackMakerMaps(GtmFile("TrackMaker", Nothing))
+        Assert.Equal("UTM", bare.GridName)
+        Assert.Equal(0.0, bare.Grids.origin)
     End Sub
 
     <Fact>
