@@ -630,7 +630,7 @@ Partial Public Class JBNT_Map
             pFeatureCursor_TFSY = Nothing
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     

@@ -126,7 +126,7 @@ Partial Public Class RepresetationMap
             Getxy4(pPolygon)
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Information, "提示")
         End Try
 
     End Sub

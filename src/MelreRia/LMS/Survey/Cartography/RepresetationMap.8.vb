@@ -17,6 +17,7 @@ Partial Public Class RepresetationMap
     ''' Fills RuleID on every GZJ feature from the GZJ_Rules coded-value list in the symbol library.
     ''' </summary>
     Private Sub setgzjID()
+        Dim pFeatureCursor As IFeatureCursor = Nothing
         Try
             Dim pFWs As IFeatureWorkspace
             pFWs = CType(pWorkSpaceOut, IFeatureWorkspace)
@@ -32,7 +33,7 @@ Partial Public Class RepresetationMap
             Dim pDomoain As IDomain = pWorkspaceDomains.DomainByName("GZJ_Rules")
             Dim pCodeDomain As ICodedValueDomain = CType(pDomoain, ICodedValueDomain)
 
-            Dim pFeatureCursor As IFeatureCursor = pFcls.Update(Nothing, False)
+            pFeatureCursor = pFcls.Update(Nothing, False)
             Dim pFeature As IFeature
             Dim i As Integer
             Dim index As Integer = pFcls.Fields.FindField("RuleID")
@@ -40,6 +41,7 @@ Partial Public Class RepresetationMap
             pFeature = pFeatureCursor.NextFeature
 
             While Not pFeature Is Nothing
+                Tvalue = ""
                 ' Branch order sets priority. Linetype 0011 or 0001 always maps to "0011", even
                 ' when ZDJ is set. Any other linetype with a non-zero ZDJ is keyed by ZDJ, so the
                 ' later linetype branches apply only where ZDJ is 0. For example, ZDJ 3 with a
@@ -71,11 +73,10 @@ Partial Public Class RepresetationMap
                     Tvalue = "0010"
 
                 End If
-                ' Tvalue is declared outside the loop and keeps the previous feature's key. So
-                ' this exit only happens before any feature has matched a branch. It then ends the
-                ' whole pass, not just this feature.
+                ' A feature that matches no branch is left unwritten, and the pass moves on.
                 If Tvalue.Length = 0 Then
-                    Exit Sub
+                    pFeature = pFeatureCursor.NextFeature
+                    Continue While
                 End If
                 ' Keys are matched against the domain's code names, and the domain's code value is
                 ' written to RuleID. With no match, RuleID keeps its old value, but the feature is
@@ -92,7 +93,11 @@ Partial Public Class RepresetationMap
             Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursor)
             pFeatureCursor = Nothing
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Information, "提示")
+            If Not pFeatureCursor Is Nothing Then
+                Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursor)
+                pFeatureCursor = Nothing
+            End If
         End Try
 
     End Sub
