@@ -377,7 +377,11 @@ Partial Public Class JBNT_Map
             System.Runtime.InteropServices.Marshal.ReleaseComObject(Featurecursor)
             Featurecursor = Nothing
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Information, "提示")
+            If Not Featurecursor Is Nothing Then
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(Featurecursor)
+                Featurecursor = Nothing
+            End If
         End Try
     End Sub
 #End Region

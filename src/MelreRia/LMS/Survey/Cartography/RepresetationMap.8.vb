@@ -108,6 +108,7 @@ Partial Public Class RepresetationMap
     ''' Fills RuleID on the named class from its own coded-value list, keyed by DLBM.
     ''' </summary>
     Private Sub setdltbandxzdwruleID(ByVal name As String)
+        Dim pFeatureCursor As IFeatureCursor = Nothing
         Try
             Dim pFWs As IFeatureWorkspace
             pFWs = CType(pWorkSpaceOut, IFeatureWorkspace)
@@ -118,7 +119,7 @@ Partial Public Class RepresetationMap
             Dim pDomoain As IDomain = pWorkspaceDomains.DomainByName(name & "_Rules")
             Dim pCodeDomain As ICodedValueDomain = CType(pDomoain, ICodedValueDomain)
 
-            Dim pFeatureCursor As IFeatureCursor = pFcls.Update(Nothing, False)
+            pFeatureCursor = pFcls.Update(Nothing, False)
             Dim pFeature As IFeature
             Dim i As Integer
             Dim index As Integer = pFcls.Fields.FindField("RuleID")
@@ -138,7 +139,11 @@ Partial Public Class RepresetationMap
             Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursor)
             pFeatureCursor = Nothing
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Information, "提示")
+            If Not pFeatureCursor Is Nothing Then
+                Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursor)
+                pFeatureCursor = Nothing
+            End If
         End Try
 
     End Sub
