@@ -97,12 +97,12 @@ Public Module PjLambertConformalConic
             Dim vY As Double
             Dim vZ As Double
             ' The longitude difference is wrapped into [-π, π].
-            vX = vSinLatCent * Math.IEEERemainder(GeoPoint.Longitude - vLonCent, 2 * Math.PI)
+            vX = vSinLatCent * AdjustRad(GeoPoint.Longitude - vLonCent, Math.PI)
             vX = vRho * System.Math.Sin(vX)
             ' Worked example: at the center latitude vT1 equals vT0, so vRho equals vRhoCent. On
             ' the central meridian the angle is 0, giving x = 0, y = 0 and the result
             ' (falseEasting, falseNorthing).
-            vY = vRho * System.Math.Cos(vSinLatCent * Math.IEEERemainder(GeoPoint.Longitude - vLonCent, 2 * Math.PI))
+            vY = vRho * System.Math.Cos(vSinLatCent * AdjustRad(GeoPoint.Longitude - vLonCent, Math.PI))
             vY = vRhoCent - vY
             vZ = GeoPoint.Height
 
@@ -192,7 +192,7 @@ Public Module PjLambertConformalConic
 
             Dim vLatitude As Double, vLongitude As Double, vHeight As Double
             vHeight = CartPoint.Z
-            vLongitude = Math.IEEERemainder(vTheta / vSinLatCent + vLonCent, 2 * Math.PI)
+            vLongitude = AdjustRad(vTheta / vSinLatCent + vLonCent, Math.PI)
             Dim vPhi1 As Double
             ' The starting value is the spherical latitude for t. The loop refines it with the
             ' eccentricity term.

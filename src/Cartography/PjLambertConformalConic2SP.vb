@@ -84,7 +84,7 @@ Public Module PjLambertConformalConic2SP
 
             'Planar coordinates
             '------------------
-            mF = n * Math.IEEERemainder(GeoPoint.Longitude - Longitude0, 2 * Math.PI)
+            mF = n * Functions.AdjustRad(GeoPoint.Longitude - Longitude0, Math.PI)
             ' The longitude difference is wrapped: a difference of 350 degrees is turned by n
             ' times -10, not by n times 350.
             Dim ProjectedX As Double = Rho * Math.Sin(mF)
@@ -190,7 +190,7 @@ Public Module PjLambertConformalConic2SP
             mF = Math.Atan2(Math.Sign(n) * ProjectedX, Math.Sign(n) * (RhoBase - ProjectedY))
             ' Math.Atan2 returns -pi to pi, so the longitude difference recovered here is
             ' at most that range divided by n. The longitude is wrapped into [-pi, pi].
-            Dim mLongitude As Double = Math.IEEERemainder((mF / n) + Longitude0, 2 * Math.PI)
+            Dim mLongitude As Double = Functions.AdjustRad((mF / n) + Longitude0, Math.PI)
             ' Starts from the spherical value; the loop below adds the eccentricity correction.
             Dim mLatitude As Double = HalfPi - 2 * Math.Atan(mT)
 
