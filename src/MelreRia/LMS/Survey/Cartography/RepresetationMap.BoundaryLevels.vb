@@ -156,8 +156,10 @@ Namespace MelreRia.LMS.Survey.Cartography
                 While (Not gzjzdjF Is Nothing)
                     dicode = gzjzdjF.Value(index_rule)
 
+                    Dim rightLevel As String = GetStrXZQJB(gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_QSDWDM")), gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_ZLDWDM")))
+                    Dim leftLevel As String = GetStrXZQJB(gzjzdjF.Value(gzjzdjF.Fields.FindField("LEFT_QSDWDM")), gzjzdjF.Value(gzjzdjF.Fields.FindField("LEFT_ZLDWDM")))
                     '左边和右边的行政等级不一样
-                    If GetStrXZQJB(gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_QSDWDM")), gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_ZLDWDM"))) IsNot Nothing And GetStrXZQJB(gzjzdjF.Value(gzjzdjF.Fields.FindField("LEFT_QSDWDM")), gzjzdjF.Value(gzjzdjF.Fields.FindField("LEFT_ZLDWDM"))) IsNot Nothing Then
+                    If rightLevel IsNot Nothing And leftLevel IsNot Nothing Then
                         Dim qsdm As String = gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_QSDWDM"))
                         Dim zldm As String = gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_ZLDWDM"))
                         ' Takes the second character of the level code, so "630200" gives "3" and
@@ -174,11 +176,11 @@ Namespace MelreRia.LMS.Survey.Cartography
                         Else
                             zdj = rightZdj
                         End If
-                    ElseIf (GetStrXZQJB(gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_QSDWDM")), gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_ZLDWDM"))) IsNot Nothing) Then
+                    ElseIf (rightLevel IsNot Nothing) Then
                         Dim qsdm As String = gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_QSDWDM"))
                         Dim zldm As String = gzjzdjF.Value(gzjzdjF.Fields.FindField("RIGHT_ZLDWDM"))
                         zdj = CStr(Convert.ToDouble(GetStrXZQJB(qsdm, zldm).Substring(1, 1)))
-                    ElseIf (GetStrXZQJB(gzjzdjF.Value(gzjzdjF.Fields.FindField("LEFT_QSDWDM")), gzjzdjF.Value(gzjzdjF.Fields.FindField("LEFT_ZLDWDM"))) IsNot Nothing) Then
+                    ElseIf (leftLevel IsNot Nothing) Then
                         Dim qsdm As String = gzjzdjF.Value(gzjzdjF.Fields.FindField("LEFT_QSDWDM"))
                         Dim zldm As String = gzjzdjF.Value(gzjzdjF.Fields.FindField("LEFT_ZLDWDM"))
                         zdj = CStr(Convert.ToDouble(GetStrXZQJB(qsdm, zldm).Substring(1, 1)))
