@@ -45,6 +45,11 @@ Public Class CalibrationTests
         Assert.Equal(12.5 * MPerDeg, map.gref.forCoeffCollection(1), 0.001)
         Assert.Equal(-MPerDeg / 1000, map.gref.forCoeffCollection(2), 0.000001)
         AssertPixelRoundTrip(map)
+        ' A point at the image centre gives a zero first pivot, solved by a column swap.
+        Dim centred = NewMap(500, 500, 1000, 1000)
+        FunctionsMap.EvaluateCoeffFor(centred)
+        FunctionsMap.EvaluateCoeffInv(centred)
+        AssertPixelRoundTrip(centred)
     End Sub
 
     <Fact>

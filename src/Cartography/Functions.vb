@@ -230,6 +230,7 @@ Public Module Functions
                         ' Example: {{0,1},{1,0}} swaps columns 0 and 1, giving the identity with
                         ' sign −1, so the result is −1.
                         lDeterminant = -lDeterminant
+                        lOk = True
                     End If
                 Loop Until lOk
             End If
