@@ -99,8 +99,16 @@ Public Class NmeaTests
     End Sub
 
     <Fact>
-    Public Sub StopWhenNotActiveThrows()
+    Public Sub StartAndStopSeeWhetherInputIsActive()
         Dim ex = Assert.Throws(Of Exception)(Sub() Call New NmeaComm().StopReceive())
         Assert.Equal("NMEA input is not active.", ex.Message)
+        ' A Start is seen at once by a second Start and by Stop, before its worker has run.
+        Dim nmea As New NmeaComm
+        Dim start As New GeoCoordRad(0, 0, 0)
+        nmea.StartReceiveSimulation(start, 0, 0, FunctionsMap.SetDatumDefault(), 20)
+        ex = Assert.Throws(Of Exception)(Sub() nmea.StartReceiveSimulation(start, 0, 0, FunctionsMap.SetDatumDefault(), 20))
+        Assert.Equal("NMEA simulation is already active.", ex.Message)
+        nmea.StopReceive()
+        Assert.Equal(NmeaComm.ActiveType.NoActive, nmea.Active)
     End Sub
 End Class

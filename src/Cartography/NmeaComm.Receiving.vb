@@ -60,6 +60,7 @@ Partial Public Class NmeaComm
             mFileDebug = FileDebug
             mBackgroundWorker1 = New System.ComponentModel.BackgroundWorker
             mBackgroundWorker1.WorkerSupportsCancellation = True
+            mActive = ActiveType.ActiveRS232
 
             ' The port is opened by the worker, not here. An open failure is therefore reported
             ' through NmeaCommFailed and retried every cNmeaReadTime ms, rather than thrown to the
@@ -103,6 +104,7 @@ Partial Public Class NmeaComm
 
             mBackgroundWorker1 = New System.ComponentModel.BackgroundWorker
             mBackgroundWorker1.WorkerSupportsCancellation = True
+            mActive = ActiveType.ActiveSim
 
             mBackgroundWorker1.RunWorkerAsync(ActiveType.ActiveSim)
         End If
@@ -139,6 +141,7 @@ Partial Public Class NmeaComm
 
             mBackgroundWorker1 = New System.ComponentModel.BackgroundWorker
             mBackgroundWorker1.WorkerSupportsCancellation = True
+            mActive = ActiveType.ActiveSimFile
 
             mBackgroundWorker1.RunWorkerAsync(ActiveType.ActiveSimFile)
         End If
@@ -214,15 +217,15 @@ Partial Public Class NmeaComm
         ' here use the caller's language.
         System.Threading.Thread.CurrentThread.CurrentUICulture = mCurrentCulture
         Dim sSetDateTime As Boolean = True
-        ' mActive is assigned here on the worker thread, from the argument passed to
-        ' RunWorkerAsync, not by the Start methods.
-        mActive = e.Argument
+        ' mActive is set by the Start methods before the worker runs, so a Stop or a second Start
+        ' made at once sees it. Each worker checks its own cancellation, not that of a newer one.
+        Dim lWorker As System.ComponentModel.BackgroundWorker = CType(sender, System.ComponentModel.BackgroundWorker)
 
 
         Do While True
             ' Cancellation is checked only at the top of each pass. After CancelAsync the loop
             ' still finishes its current read, parse and sleep.
-            If mBackgroundWorker1.CancellationPending Then
+            If lWorker.CancellationPending Then
                 ' When requested to cancel, set the Cancel property on 
                 ' DoWorkEventArgs to True. 
                 e.Cancel = True
@@ -283,10 +286,15 @@ Partial Public Class NmeaComm
                 Next
                 ' A non-empty last entry that fails the checksum is taken to be a sentence still
                 ' arriving. It becomes the buffer that the next read is appended to.
+                ' Otherwise every sentence in it has been parsed, and the buffer is emptied.
                 If mSplit(mSplit.Length - 1) <> "" Then
                     If Not IsValid(mSplit(mSplit.Length - 1)) Then
                         mOldString = mSplit(mSplit.Length - 1)
+                    Else
+                        mOldString = ""
                     End If
+                Else
+                    mOldString = ""
                 End If
                 System.Threading.Thread.Sleep(cNmeaReadTime)
 
