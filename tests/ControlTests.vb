@@ -135,6 +135,12 @@ Public Class ControlTests
                 Assert.Equal(Drawing.Color.LightGreen.ToArgb, bmp.GetPixel(136, 81).ToArgb)
                 Assert.NotEqual(Drawing.Color.LightGreen.ToArgb, bmp.GetPixel(16, 81).ToArgb)
             End Using
+            ' Fewer channels, and the pointer on the old satellite before any repaint.
+            s.NumChannels = 0
+            s.PseudoRandomCode = {} : s.Azimuth = {} : s.Elevation = {} : s.SignalToNoiseRatio = {} : s.Used = {}
+            sky.n = s
+            Dim move = GetType(Control).GetMethod("OnMouseMove", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            move.Invoke(sky, {New MouseEventArgs(MouseButtons.None, 0, 134, 75, 0)})
         End Using
     End Sub
 End Class

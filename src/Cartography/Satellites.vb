@@ -41,6 +41,8 @@ Public Class Satellites
         End Get
         Set(ByVal Value As SatellitesType)
             mSatellites = Value
+            ' The hit areas belong to the old channels; the next paint builds them again.
+            mArea = Nothing
             Me.Invalidate()
         End Set
     End Property
