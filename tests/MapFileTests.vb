@@ -64,9 +64,23 @@ IWH,Map Image Width/Height,1000,1000
     Public Sub OziMapReadWriteRoundTrip()
         Dim ozi As New FunctionsOzi.OziMaps(TempFile("ozi.map", OziMap))
         AssertOzi(ozi)
+        ' Reading again replaces the points instead of adding to them.
+        ozi.ReadFile(TempFile("ozi.map"))
+        AssertOzi(ozi)
         ozi.OziDatum = "WGS 84"
-        ozi.WriteFile(TempFile("ozi-out.map"))
-        AssertOzi(New FunctionsOzi.OziMaps(TempFile("ozi-out.map")))
+        ' 2.5125° is 2° 30.75', written with a decimal point also where the culture uses a comma.
+        ozi.OziMagneticVariation = 2.5125D
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("it-IT")
+        Try
+            ozi.WriteFile(TempFile("ozi-out.map"))
+            Assert.Contains("Magnetic Variation,2,30.75,E", IO.File.ReadAllLines(TempFile("ozi-out.map")))
+            Dim back As New FunctionsOzi.OziMaps(TempFile("ozi-out.map"))
+            AssertOzi(back)
+            Assert.InRange(back.OziMagneticVariation, 2.5D, 2.52D)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     <Fact>
@@ -100,6 +114,8 @@ P1=800.00000000,600.00000000,A,13.00000000,46.50000000
         Assert.Equal(800D, compe.CompeGrefPntCollection(1).x)
         Assert.Equal(13D, compe.CompeGrefPntCollection(1).coordX)
         Assert.Equal(46.5D, compe.CompeGrefPntCollection(1).coordY)
+        compe.ReadFile(TempFile("map.imp"))
+        Assert.Equal(2, compe.CompeGrefPntCollection.Length)
 
         Dim utm As New FunctionsCompeGps.CompeGpsMaps(TempFile("utm.imp", "CompeGPS MAP File
 Projection=19,UTM,32,N,
@@ -132,6 +148,8 @@ Border and Scale
         Assert.Equal(13D, tuner.GpsTunerGrefPntCollection(1).lon)
         Assert.Equal(46.5D, tuner.GpsTunerBoundsMinLat)
         Assert.Equal(92.7D, tuner.GpsTunerScaleY)
+        tuner.ReadFile(TempFile("map.cal"))
+        Assert.Equal(2, tuner.GpsTunerGrefPntCollection.Length)
         tuner.GpsTunerImageFileName = "C:\maps\Città alta.jpg"
         tuner.WriteFile(TempFile("out.cal"))
         Dim back As New FunctionsGpsTuner.GpsTunerMaps(TempFile("out.cal"))

@@ -80,6 +80,8 @@ Public Module FunctionsOzi
       Dim coord As Coordinates.CoordDMM
       Dim sign As Integer
       Counter = -1
+      ' A new read replaces the points of an earlier one.
+      OziGrefPntCollection = Nothing
       ' The first seven lines are fixed header fields by position. Every later line is recognised
       ' by its leading keyword, so their order does not matter.
       While sr.Peek() >= 0
@@ -109,7 +111,7 @@ Public Module FunctionsOzi
               ' When either field is blank the previous value is kept, which is 0 on a new
               ' instance.
               If aryfield(1).Trim() <> "" And aryfield(2).Trim() <> "" Then
-                coord = New Coordinates.CoordDMM(sign, CInt(aryfield(1).Trim()), CInt(aryfield(2).Trim()))
+                coord = New Coordinates.CoordDMM(sign, CInt(aryfield(1).Trim()), CInt(Double.Parse(aryfield(2).Trim(), AppCultureInfo)))
                 OziMagneticVariation = DmmToDeg(coord)
               End If
             End If
@@ -474,7 +476,7 @@ Public Module FunctionsOzi
         sr.WriteLine("Magnetic Variation,,,E")
       Else
         cDmm = DegToDmm(OziMagneticVariation, 15)
-        sr.WriteLine("Magnetic Variation," & cDmm.Degree.ToString() & "," & cDmm.Minutes.ToString() & "," & If(cDmm.Sign < 0, "W", "E"))
+        sr.WriteLine("Magnetic Variation," & cDmm.Degree.ToString() & "," & cDmm.Minutes.ToString(nfi) & "," & If(cDmm.Sign < 0, "W", "E"))
       End If
       sr.WriteLine("Map Projection," & OziOriginalProjectionName & ",PolyCal,No,AutoCalOnly,No,BSBUseWPX,No")
       ' Scrittura RasterPoint e GrafPoint

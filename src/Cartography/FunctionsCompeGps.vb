@@ -86,6 +86,8 @@ Public Module FunctionsCompeGps
             Dim j As Integer
 
             Dim Index As Integer = -1
+            ' A new read replaces the points of an earlier one.
+            CompeGrefPntCollection = Nothing
 
             Do While f.Peek >= 0
                 Dim line As String = f.ReadLine

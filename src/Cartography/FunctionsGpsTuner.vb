@@ -81,6 +81,8 @@ Public Module FunctionsGpsTuner
             ' This stays at Int32.MaxValue until the Border line is found, so every line after the
             ' four header lines counts as a reference point.
             Dim iLineBeginTunerGrefPnt As Integer = Int32.MaxValue
+            ' A new read replaces the points of an earlier one.
+            GpsTunerGrefPntCollection = Nothing
             Dim sLine As String, sLineSplit() As String
             ' Preleva le informazioni dal file di calibrazione e le archivia nel recordset
             While myStreamReader.Peek >= 0
