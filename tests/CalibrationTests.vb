@@ -76,6 +76,9 @@ Public Class CalibrationTests
         Assert.Contains("Projection: Longitude/Latitude", info)
         Assert.Contains("Georeference", info)
         Assert.Contains("Inverse coefficients", info)
+        ' Seen from the far side of the globe, no reference point can be projected.
+        map.proj = ProjectionTests.Proj("Orthographic", -168, 0)
+        Assert.Contains("Projection: Orthographic", FunctionsMap.GetMapInformation("test.map", map, wgs84, wgs84))
     End Sub
 
     <Fact>

@@ -811,8 +811,9 @@ Public Module FunctionsMap
                     lMapInfo = lMapInfo & lSpaces & My.Resources.Messages.MapPixel & " X: " & lMap.gref.grefpntCollection(i).x.ToString & lSpaces & My.Resources.Messages.MapPixel & " Y: " & lMap.gref.grefpntCollection(i).y.ToString & vbNewLine
                     lMapInfo = lMapInfo & lSpaces & My.Resources.Messages.MapLongitude & ": " & lMap.gref.grefpntCollection(i).lon.ToString(AppCultureInfo) & lSpaces & My.Resources.Messages.MapLatitude & ": " & lMap.gref.grefpntCollection(i).lat.ToString(AppCultureInfo) & vbNewLine
                     ' The projected pair is listed only when it differs from the UTM pair, so the
-                    ' same numbers are not shown twice.
-                    If lCoordXY.X <> lGeoCordUTM.X Or lCoordXY.Y <> lGeoCordUTM.Y Then lMapInfo = lMapInfo & lSpaces & My.Resources.Messages.MapProjEast & ": " & Math.Round(lCoordXY.X, 1).ToString & lSpaces & My.Resources.Messages.MapProjNorth & ": " & Math.Round(lCoordXY.Y, 1).ToString & vbNewLine
+                    ' same numbers are not shown twice, and not at all for a point the projection
+                    ' cannot reach.
+                    If Not IsNothing(lCoordXY) AndAlso (lCoordXY.X <> lGeoCordUTM.X Or lCoordXY.Y <> lGeoCordUTM.Y) Then lMapInfo = lMapInfo & lSpaces & My.Resources.Messages.MapProjEast & ": " & Math.Round(lCoordXY.X, 1).ToString & lSpaces & My.Resources.Messages.MapProjNorth & ": " & Math.Round(lCoordXY.Y, 1).ToString & vbNewLine
                     lMapInfo = lMapInfo & lSpaces & My.Resources.Messages.MapUTMEast & ": " & Math.Round(lGeoCordUTM.X, 1).ToString & lSpaces & My.Resources.Messages.MapUTMNorth & ": " & Math.Round(lGeoCordUTM.Y, 1).ToString & lSpaces & My.Resources.Messages.MapUTMZone & ": " & lGeoCordUTM.Zone.ToString & lGeoCordUTM.ZoneNS & vbNewLine
                 Next
             End If
