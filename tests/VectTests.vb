@@ -38,6 +38,7 @@ Public Class VectTests
     End Sub
 
     ' A shapefile of one shape type; each record is a list of parts, each part a list of x, y.
+    ' A record with no parts is written as a null shape.
     Private Shared Function Shp(name As String, type As Integer, ParamArray records As Double()()()) As String
         Dim file = MapFileTests.TempFile(name & ".shp")
         Dim body As New MemoryStream
@@ -45,10 +46,10 @@ Public Class VectTests
             For r = 0 To records.Length - 1
                 Dim parts = records(r)
                 Dim n = parts.Sum(Function(p) p.Length \ 2)
-                Dim content = If(type = 1, 20, 44 + 4 * parts.Length + 16 * n)
+                Dim content = If(parts.Length = 0, 4, If(type = 1, 20, 44 + 4 * parts.Length + 16 * n))
                 BE(w, r + 1) : BE(w, content \ 2)
-                w.Write(type)
-                If type <> 1 Then
+                w.Write(If(parts.Length = 0, 0, type))
+                If type <> 1 AndAlso parts.Length > 0 Then
                     w.Write(New Byte(31) {})
                     w.Write(parts.Length) : w.Write(n)
                     Dim start = 0
@@ -82,7 +83,7 @@ Public Class VectTests
         Dim map = UtmMap()
         Dim wgs84 = FunctionsMap.SetDatumDefault()
         Dim lonlat = FunctionsMap.SetProjDefault()
-        Dim points = Shp("points", 1, Pt(12.4922, 41.8902), Pt(12.5, 41.9))
+        Dim points = Shp("points", 1, New Double()() {}, Pt(12.4922, 41.8902), Pt(12.5, 41.9))
         Dim header = LoadHeaderShp(points)
         Assert.Equal(9994, header.fileCode)
         Assert.Equal(1, header.shapeType)

@@ -456,6 +456,10 @@ Public Module FunctionsVect
                 shpType = GetInteger(buf4Bytes, 0, False)
 
                 Select Case shpType
+                    ' A null shape carries only its type word, and its dbf row is skipped with it.
+                    Case ShapeTypes.NullShape
+                        If Not IsNothing(dbfDataReader) Then dbfDataReader.Read()
+
                     Case ShapeTypes.Point, ShapeTypes.PointM, ShapeTypes.PointZ
                         ' 2 doppie (x,y) da 8 byte ciascuna
                         Dim nintPart As Integer
@@ -468,8 +472,8 @@ Public Module FunctionsVect
                         streamReader.Read(buf8Bytes2, 0, nintPart)
                         Dim toponym As New XsdToponyms.toponymType
                         If fieldAttrib.nameField <> "" Or fieldAttrib.type1Field <> "" Or fieldAttrib.type2Field <> "" Or fieldAttrib.type3Field <> "" Or fieldAttrib.eleField <> "" Then
-                            ' A dbf row is read only for point records, so rows pair with point
-                            ' records in file order. The other record kinds in this function leave
+                            ' A dbf row is read only for point and null records, so rows pair with
+                            ' them in file order. The other record kinds in this function leave
                             ' the cursor where it is.
                             dbfDataReader.Read()
                             If fieldAttrib.nameField <> "" AndAlso Not IsDBNull(dbfDataReader(fieldAttrib.nameField)) Then toponym.name = dbfDataReader(fieldAttrib.nameField).ToString
@@ -723,10 +727,11 @@ Public Module FunctionsVect
                 shpType = GetInteger(buf4Bytes, 0, False)
 
                 Select Case shpType
-                    ' A null shape carries only its type word, so nothing further is read. No dbf
-                    ' row is consumed for it, so rows pair with the non-null records in order.
+                    ' A null shape carries only its type word, so nothing further is read. Its dbf
+                    ' row is consumed, so later rows stay paired with later records.
                     Case ShapeTypes.NullShape
                         ' Salta il record
+                        If fieldAttrib.labelField <> "" Then dbfDataReader.Read()
 
                     Case ShapeTypes.Point, ShapeTypes.PointM, ShapeTypes.PointZ
                         ' 2 doppie (x,y) da 8 byte ciascuna
@@ -1247,7 +1252,8 @@ Public Module FunctionsVect
                 streamWriterShx.Write(bufHeader)
 
                 ' Index offsets are in 16-bit words from the start of the file. The first record
-                ' follows the 50-word header.
+                ' follows the 50-word header, each later one the previous record's 4-word header
+                ' and content.
                 recOffs = 50
 
                 Dim p As Integer
@@ -1280,7 +1286,7 @@ Public Module FunctionsVect
                     bufHeader = PutInteger(recOffs, bufHeader, 0, True)
                     bufHeader = PutInteger(recSize, bufHeader, 4, True)
                     streamWriterShx.Write(bufHeader)
-                    recOffs = recOffs + recSize
+                    recOffs = recOffs + 4 + recSize
 
                     ' Shp: elemento
                     bufHeader = New Char(7) {}
@@ -1413,7 +1419,7 @@ Public Module FunctionsVect
                     bufHeader = PutInteger(recOffs, bufHeader, 0, True)
                     bufHeader = PutInteger(recSize, bufHeader, 4, True)
                     streamWriterShx.Write(bufHeader)
-                    recOffs = recOffs + recSize
+                    recOffs = recOffs + 4 + recSize
 
                     ' Shp: elemento
                     bufHeader = New Char(7) {}
@@ -1570,7 +1576,7 @@ Public Module FunctionsVect
                     bufHeader = PutInteger(recOffs, bufHeader, 0, True)
                     bufHeader = PutInteger(recSize, bufHeader, 4, True)
                     streamWriterShx.Write(bufHeader)
-                    recOffs = recOffs + recSize
+                    recOffs = recOffs + 4 + recSize
 
                     ' Shp: elemento
                     bufHeader = New Char(7) {}
@@ -1735,7 +1741,7 @@ Public Module FunctionsVect
                     bufHeader = PutInteger(recOffs, bufHeader, 0, True)
                     bufHeader = PutInteger(recSize, bufHeader, 4, True)
                     streamWriterShx.Write(bufHeader)
-                    recOffs = recOffs + recSize
+                    recOffs = recOffs + 4 + recSize
 
                     ' Shp: elemento
                     bufHeader = New Char(7) {}
