@@ -12,22 +12,31 @@ Public Class SheetLayout
     Public ReadOnly Elements As New List(Of PageElement)
 
     Public Sub New()
-        Dim start As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Example.exe") & """ sheet DrawMap J50G001001") With {
+        For Each line In Run("DrawMap")
+            Dim m = Regex.Match(line, "^(\w+)(?: \[([^\]]+)\])?(?: ""(.*)"")? at \(([-\d.]+), ([-\d.]+)\)-\(([-\d.]+), ([-\d.]+)\)$")
+            If m.Success Then
+                Dim n = Function(i As Integer) Double.Parse(m.Groups(i).Value, Globalization.CultureInfo.InvariantCulture)
+                Elements.Add(New PageElement With {.Kind = m.Groups(1).Value, .Name = m.Groups(2).Value, .Text = m.Groups(3).Value,
+                                                   .XMin = n(4), .YMin = n(5), .XMax = n(6), .YMax = n(7)})
+            End If
+        Next
+    End Sub
+
+    ' The lines the example prints for one map-sheet class.
+    Public Shared Function Run(kind As String) As List(Of String)
+        Dim start As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Example.exe") & """ sheet " & kind & " J50G001001") With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .StandardOutputEncoding = Text.Encoding.UTF8}
+        Dim lines As New List(Of String)
         Using example = Process.Start(start)
             Dim line = example.StandardOutput.ReadLine()
             Do While line IsNot Nothing
-                Dim m = Regex.Match(line, "^(\w+)(?: \[([^\]]+)\])?(?: ""(.*)"")? at \(([-\d.]+), ([-\d.]+)\)-\(([-\d.]+), ([-\d.]+)\)$")
-                If m.Success Then
-                    Dim n = Function(i As Integer) Double.Parse(m.Groups(i).Value, Globalization.CultureInfo.InvariantCulture)
-                    Elements.Add(New PageElement With {.Kind = m.Groups(1).Value, .Name = m.Groups(2).Value, .Text = m.Groups(3).Value,
-                                                       .XMin = n(4), .YMin = n(5), .XMax = n(6), .YMax = n(7)})
-                End If
+                lines.Add(line)
                 line = example.StandardOutput.ReadLine()
             Loop
             example.WaitForExit()
         End Using
-    End Sub
+        Return lines
+    End Function
 
     Public Function Frame() As PageElement
         Return Elements.Single(Function(e) e.Name = "Layers")
@@ -131,6 +140,17 @@ Public Class SheetTests
         For Each label In {New Object() {"0", 2}, New Object() {"200", 4}, New Object() {"800m", 10}, New Object() {"100", 1}, New Object() {"m200", 0}}
             Assert.Equal(bar.XMin + CInt(label(1)), page.Elements.Single(Function(e) e.Text = CStr(label(0))).XMin, 2)
         Next
+    End Sub
+End Class
+
+' JBNT_Map as the example runs it: its boundary levels need GZJ_ZDJ, which no step here makes.
+Public Class JbntSheetTests
+
+    <Fact>
+    Public Sub BoundaryLevelsShowTheirError()
+        Dim lines = SheetLayout.Run("JBNT_Map")
+        Dim done = lines.IndexOf("produce_zdj: done")
+        Assert.StartsWith("  message: Feature class GZJ_ZDJ not found", lines(done - 1))
     End Sub
 End Class
 

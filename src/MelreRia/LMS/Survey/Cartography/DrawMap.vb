@@ -2496,6 +2496,8 @@ doloop:         pfeature = pCurosr.NextFeature()
                 pMultiPoint = CType(pFeature.ShapeCopy, IMultipoint)
                 pPoint.PutCoords(pMultiPoint.Envelope.XMin, pMultiPoint.Envelope.YMin) '获得连线点的位置
                 pPoint = pltopage(pPoint)
+                ' A point near neither end of its line gets no label.
+                pPoint2 = Nothing
                 ' Compared in map units. The point must lie within 0.1 of the line's first vertex,
                 ' and the direction is then taken from that vertex to the second one.
                 If System.Math.Abs(pPointCollection.Point(0).X - pMultiPoint.Envelope.XMin) < 0.1 And System.Math.Abs(pPointCollection.Point(0).Y - pMultiPoint.Envelope.YMin) < 0.1 Then
@@ -2511,34 +2513,36 @@ doloop:         pfeature = pCurosr.NextFeature()
                     pPoint3 = pPointCollection.Point(pPointCollection.PointCount - 2)
                     pPoint1 = pltopage(pPoint2)
                 End If
-                Dim l2 As Double = pPoint3.X - pPoint2.X
-                Dim l3 As Double = pPoint3.Y - pPoint2.Y
-                Dim coorx, coory As Double
-                coorx = System.Math.Abs(pPoint3.X - pPoint2.X)
-                coory = System.Math.Abs(pPoint3.Y - pPoint2.Y)
-                Dim direct As Integer = 0
-                ' pPoint is in page centimetres, like the corner points, so 10 means within 10 cm
-                ' of that side. Mostly vertical lines get 1–4: upward (l3 > 0) or downward, near
-                ' the west or the east edge. Mostly horizontal lines get 5–8: eastward (l2 > 0) or
-                ' westward, near the north or the south edge. When no case matches, direct is 0.
-                If coory > coorx And l3 > 0 And System.Math.Abs(pPoint.X - pointnw.X) < 10 Then
-                    direct = 1
-                ElseIf coory > coorx And l3 > 0 And System.Math.Abs(pPoint.X - pointne.X) < 10 Then
-                    direct = 2
-                ElseIf coory > coorx And l3 < 0 And System.Math.Abs(pPoint.X - pointnw.X) < 10 Then
-                    direct = 3
-                ElseIf coory > coorx And l3 < 0 And System.Math.Abs(pPoint.X - pointne.X) < 10 Then
-                    direct = 4
-                ElseIf coory < coorx And l2 > 0 And System.Math.Abs(pPoint.Y - pointne.Y) < 10 Then
-                    direct = 5
-                ElseIf coory < coorx And l2 > 0 And System.Math.Abs(pPoint.Y - pointse.Y) < 10 Then
-                    direct = 6
-                ElseIf coory < coorx And l2 < 0 And System.Math.Abs(pPoint.Y - pointne.Y) < 10 Then
-                    direct = 7
-                ElseIf coory < coorx And l2 < 0 And System.Math.Abs(pPoint.Y - pointse.Y) < 10 Then
-                    direct = 8
+                If pPoint2 IsNot Nothing Then
+                    Dim l2 As Double = pPoint3.X - pPoint2.X
+                    Dim l3 As Double = pPoint3.Y - pPoint2.Y
+                    Dim coorx, coory As Double
+                    coorx = System.Math.Abs(pPoint3.X - pPoint2.X)
+                    coory = System.Math.Abs(pPoint3.Y - pPoint2.Y)
+                    Dim direct As Integer = 0
+                    ' pPoint is in page centimetres, like the corner points, so 10 means within 10 cm
+                    ' of that side. Mostly vertical lines get 1–4: upward (l3 > 0) or downward, near
+                    ' the west or the east edge. Mostly horizontal lines get 5–8: eastward (l2 > 0) or
+                    ' westward, near the north or the south edge. When no case matches, direct is 0.
+                    If coory > coorx And l3 > 0 And System.Math.Abs(pPoint.X - pointnw.X) < 10 Then
+                        direct = 1
+                    ElseIf coory > coorx And l3 > 0 And System.Math.Abs(pPoint.X - pointne.X) < 10 Then
+                        direct = 2
+                    ElseIf coory > coorx And l3 < 0 And System.Math.Abs(pPoint.X - pointnw.X) < 10 Then
+                        direct = 3
+                    ElseIf coory > coorx And l3 < 0 And System.Math.Abs(pPoint.X - pointne.X) < 10 Then
+                        direct = 4
+                    ElseIf coory < coorx And l2 > 0 And System.Math.Abs(pPoint.Y - pointne.Y) < 10 Then
+                        direct = 5
+                    ElseIf coory < coorx And l2 > 0 And System.Math.Abs(pPoint.Y - pointse.Y) < 10 Then
+                        direct = 6
+                    ElseIf coory < coorx And l2 < 0 And System.Math.Abs(pPoint.Y - pointne.Y) < 10 Then
+                        direct = 7
+                    ElseIf coory < coorx And l2 < 0 And System.Math.Abs(pPoint.Y - pointse.Y) < 10 Then
+                        direct = 8
+                    End If
+                    CreateText(Pposition, 10, CType(pPoint1, Point), direct)
                 End If
-                CreateText(Pposition, 10, CType(pPoint1, Point), direct)
             End If
             pFeature = pFeatureCursor.NextFeature()
         End While
@@ -2662,12 +2666,12 @@ doloop:         pfeature = pCurosr.NextFeature()
     ''' already updated stay updated.
     ''' </summary>
     Public Sub produce_zdj()
+        Dim pGZJ_IdentityCursor As IFeatureCursor = Nothing, pGZJCursor As IFeatureCursor = Nothing
         Try
             Dim zd As String
             Dim stringtemp, stringtemp2 As String
             Dim JXLX As String
             Dim pGZJ_Identity, pGZJ As IFeatureClass
-            Dim pGZJ_IdentityCursor, pGZJCursor As IFeatureCursor
             Dim pGZJ_IdentityFeature, pGZJFeature As IFeature
             Dim pFeatureWorkspace = CType(Me.pWorkSpaceOut, IFeatureWorkspace)
             Dim FID_GZJ_Identity, FID_GZJ As Integer
@@ -2742,6 +2746,9 @@ doloop:         pfeature = pCurosr.NextFeature()
             pGZJ_IdentityCursor = Nothing
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, "提示")
+        Finally
+            If Not pGZJCursor Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(pGZJCursor)
+            If Not pGZJ_IdentityCursor Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(pGZJ_IdentityCursor)
         End Try
     End Sub
 #End Region

@@ -255,6 +255,8 @@ Partial Public Class JBNT_Map
                 pmultipoint.Project(pProjectMXD)
                 XZQPoint.PutCoords(pmultipoint.Envelope.XMin, pmultipoint.Envelope.YMin)
                 XZQPoint = pltopage(XZQPoint)
+                ' A point near neither end of its line gets no label.
+                pendPoint = Nothing
                 ' The end of the line within 0.1 of the point's lower-left corner is the labelled
                 ' end, and the neighbouring vertex gives the direction. If both ends match, the
                 ' last end wins.
@@ -268,43 +270,45 @@ Partial Public Class JBNT_Map
                     psecondPoint = pPointCollection.Point(pPointCollection.PointCount - 2)
                     pPoint = pltopage(pendPoint)
                 End If
-                Dim xlength, ylength, Xchaju, ychaju As Double
-                xlength = psecondPoint.X - pendPoint.X
-                ylength = psecondPoint.Y - pendPoint.Y
-                Xchaju = Math.Abs(psecondPoint.X - pendPoint.X)
-                ychaju = Math.Abs(psecondPoint.Y - pendPoint.Y)
-                Dim type As Integer = 0
-                ' Types 1-4 are for a mostly vertical line (|dy| > |dx|) going up or down, near
-                ' the X of pointnw or pointne. Types 5-8 are for a mostly horizontal line going
-                ' right or left, near the Y of pointne or pointse. The tolerance of 10 applies to
-                ' pltopage output. For example, dy = 3, dx = 1 and XZQPoint.X within 10 of
-                ' pointnw.X gives type 1.
-                If (ychaju > Xchaju) And ylength > 0 And (Math.Abs(XZQPoint.X - pointnw.X) < 10) Then
-                    type = 1
+                If pendPoint IsNot Nothing Then
+                    Dim xlength, ylength, Xchaju, ychaju As Double
+                    xlength = psecondPoint.X - pendPoint.X
+                    ylength = psecondPoint.Y - pendPoint.Y
+                    Xchaju = Math.Abs(psecondPoint.X - pendPoint.X)
+                    ychaju = Math.Abs(psecondPoint.Y - pendPoint.Y)
+                    Dim type As Integer = 0
+                    ' Types 1-4 are for a mostly vertical line (|dy| > |dx|) going up or down, near
+                    ' the X of pointnw or pointne. Types 5-8 are for a mostly horizontal line going
+                    ' right or left, near the Y of pointne or pointse. The tolerance of 10 applies to
+                    ' pltopage output. For example, dy = 3, dx = 1 and XZQPoint.X within 10 of
+                    ' pointnw.X gives type 1.
+                    If (ychaju > Xchaju) And ylength > 0 And (Math.Abs(XZQPoint.X - pointnw.X) < 10) Then
+                        type = 1
 
-                ElseIf (ychaju > Xchaju) And ylength > 0 And (Math.Abs(XZQPoint.X - pointne.X) < 10) Then
-                    type = 2
+                    ElseIf (ychaju > Xchaju) And ylength > 0 And (Math.Abs(XZQPoint.X - pointne.X) < 10) Then
+                        type = 2
 
-                ElseIf (ychaju > Xchaju) And (ylength < 0) And (Math.Abs(XZQPoint.X - pointnw.X) < 10) Then
-                    type = 3
+                    ElseIf (ychaju > Xchaju) And (ylength < 0) And (Math.Abs(XZQPoint.X - pointnw.X) < 10) Then
+                        type = 3
 
-                ElseIf (ychaju > Xchaju) And (ylength < 0) And (Math.Abs(XZQPoint.X - pointne.X) < 10) Then
-                    type = 4
+                    ElseIf (ychaju > Xchaju) And (ylength < 0) And (Math.Abs(XZQPoint.X - pointne.X) < 10) Then
+                        type = 4
 
-                ElseIf (ychaju < Xchaju) And (xlength > 0) And (Math.Abs(XZQPoint.Y - pointne.Y) < 10) Then
-                    type = 5
+                    ElseIf (ychaju < Xchaju) And (xlength > 0) And (Math.Abs(XZQPoint.Y - pointne.Y) < 10) Then
+                        type = 5
 
-                ElseIf (ychaju < Xchaju) And (xlength > 0) And (Math.Abs(XZQPoint.Y - pointse.Y) < 10) Then
-                    type = 6
+                    ElseIf (ychaju < Xchaju) And (xlength > 0) And (Math.Abs(XZQPoint.Y - pointse.Y) < 10) Then
+                        type = 6
 
-                ElseIf (ychaju < Xchaju) And (xlength < 0) And (Math.Abs(XZQPoint.Y - pointne.Y) < 10) Then
-                    type = 7
+                    ElseIf (ychaju < Xchaju) And (xlength < 0) And (Math.Abs(XZQPoint.Y - pointne.Y) < 10) Then
+                        type = 7
 
-                ElseIf (ychaju < Xchaju) And (xlength < 0) And (Math.Abs(XZQPoint.Y - pointse.Y) < 10) Then
-                    type = 8
+                    ElseIf (ychaju < Xchaju) And (xlength < 0) And (Math.Abs(XZQPoint.Y - pointse.Y) < 10) Then
+                        type = 8
 
+                    End If
+                    CreateText(XZQMC, 10, pPoint, type)
                 End If
-                CreateText(XZQMC, 10, pPoint, type)
 
             End If
             pFea = pFeatureCursor.NextFeature
@@ -518,7 +522,7 @@ Partial Public Class JBNT_Map
             System.Runtime.InteropServices.Marshal.ReleaseComObject(pfcin)
             pfcin = Nothing
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Information, "提示")
         Finally
             If Not pFeatureCursorout Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursorout)
             If Not pFeatureCursorin Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursorin)

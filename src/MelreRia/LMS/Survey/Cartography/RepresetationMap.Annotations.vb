@@ -569,6 +569,8 @@ Partial Public Class RepresetationMap
                 pMpoint.Project(pProjectMXD)
                 pPoint.PutCoords(pMpoint.Envelope.XMin, pMpoint.Envelope.YMin)
                 pPoint = pltopage(pPoint)
+                ' A point near neither end of its line gets no label.
+                pLPoint = Nothing
                 '经过反投影后的新的中间线坐标用新坐标判断旋转角度
                 If (Math.Abs(pPCoundary.Point(0).X - pMpoint.Envelope.XMin) < 0.1) And (Math.Abs(pPCoundary.Point(0).Y - pMpoint.Envelope.YMin) < 0.1) Then
                     pLPoint = pPCoundary.Point(0)
@@ -580,35 +582,37 @@ Partial Public Class RepresetationMap
                     pRPoint = pPCoundary.Point(pPCoundary.PointCount - 2)
                     pBPoint = pltopage(pLPoint)
                 End If
-                ' Example: a first vertex at (0,0) and a second at (1,5) give dy > dx with dyy >
-                ' 0. The case is then 1 or 2, depending on whether the page point lies within 10
-                ' of pointnw.X or pointne.X.
-                Dim dyx As Double = pRPoint.X - pLPoint.X
-                Dim dyy As Double = pRPoint.Y - pLPoint.Y
-                Dim dx As Double = Math.Abs(pRPoint.X - pLPoint.X)
-                Dim dy As Double = Math.Abs(pRPoint.Y - pLPoint.Y)
-                ' Steep lines (dy > dx) pick cases 1-4 by direction and by nearness to the west or
-                ' east corner X. Shallow lines pick cases 5-8 by direction and by nearness to the
-                ' north or south corner Y. When dy equals dx, or no edge is within 10, i is 0.
-                i = 0
-                If (dy > dx And dyy > 0 And Math.Abs(pPoint.X - pointnw.X) < 10) Then
-                    i = 1
-                ElseIf (dy > dx And dyy > 0 And Math.Abs(pPoint.X - pointne.X) < 10) Then
-                    i = 2
-                ElseIf (dy > dx And dyy < 0 And Math.Abs(pPoint.X - pointnw.X) < 10) Then
-                    i = 3
-                ElseIf (dy > dx And dyy < 0 And Math.Abs(pPoint.X - pointne.X) < 10) Then
-                    i = 4
-                ElseIf (dy < dx And dyx > 0 And Math.Abs(pPoint.Y - pointne.Y) < 10) Then
-                    i = 5
-                ElseIf (dy < dx And dyx > 0 And Math.Abs(pPoint.Y - pointse.Y) < 10) Then
-                    i = 6
-                ElseIf (dy < dx And dyx < 0 And Math.Abs(pPoint.Y - pointne.Y) < 10) Then
-                    i = 7
-                ElseIf (dy < dx And dyx < 0 And Math.Abs(pPoint.Y - pointse.Y) < 10) Then
-                    i = 8
+                If pLPoint IsNot Nothing Then
+                    ' Example: a first vertex at (0,0) and a second at (1,5) give dy > dx with dyy >
+                    ' 0. The case is then 1 or 2, depending on whether the page point lies within 10
+                    ' of pointnw.X or pointne.X.
+                    Dim dyx As Double = pRPoint.X - pLPoint.X
+                    Dim dyy As Double = pRPoint.Y - pLPoint.Y
+                    Dim dx As Double = Math.Abs(pRPoint.X - pLPoint.X)
+                    Dim dy As Double = Math.Abs(pRPoint.Y - pLPoint.Y)
+                    ' Steep lines (dy > dx) pick cases 1-4 by direction and by nearness to the west or
+                    ' east corner X. Shallow lines pick cases 5-8 by direction and by nearness to the
+                    ' north or south corner Y. When dy equals dx, or no edge is within 10, i is 0.
+                    i = 0
+                    If (dy > dx And dyy > 0 And Math.Abs(pPoint.X - pointnw.X) < 10) Then
+                        i = 1
+                    ElseIf (dy > dx And dyy > 0 And Math.Abs(pPoint.X - pointne.X) < 10) Then
+                        i = 2
+                    ElseIf (dy > dx And dyy < 0 And Math.Abs(pPoint.X - pointnw.X) < 10) Then
+                        i = 3
+                    ElseIf (dy > dx And dyy < 0 And Math.Abs(pPoint.X - pointne.X) < 10) Then
+                        i = 4
+                    ElseIf (dy < dx And dyx > 0 And Math.Abs(pPoint.Y - pointne.Y) < 10) Then
+                        i = 5
+                    ElseIf (dy < dx And dyx > 0 And Math.Abs(pPoint.Y - pointse.Y) < 10) Then
+                        i = 6
+                    ElseIf (dy < dx And dyx < 0 And Math.Abs(pPoint.Y - pointne.Y) < 10) Then
+                        i = 7
+                    ElseIf (dy < dx And dyx < 0 And Math.Abs(pPoint.Y - pointse.Y) < 10) Then
+                        i = 8
+                    End If
+                    CreateText(pTextPolyline, 10, pBPoint, i)
                 End If
-                CreateText(pTextPolyline, 10, pBPoint, i)
             End If
             System.Runtime.InteropServices.Marshal.ReleaseComObject(pCursortosearch)
 

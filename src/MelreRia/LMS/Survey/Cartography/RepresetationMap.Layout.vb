@@ -19,8 +19,8 @@ Namespace MelreRia.LMS.Survey.Cartography
 Partial Public Class RepresetationMap
 
     Public Sub LoadMXD(ByVal strTCNames As String, ByVal strMXDName As String)
-        ' Errors are caught and not reported. A failure leaves the layout built only up to the
-        ' failing step.
+        ' An error is shown in a message box, and the layout stays built only up to the failing
+        ' step.
         Try
             Dim pGeoFeatureLayer As IGeoFeatureLayer
             Dim pFeaLayer As IFeatureLayer
