@@ -287,12 +287,8 @@ Partial Public Class NmeaComm
                 ' A non-empty last entry that fails the checksum is taken to be a sentence still
                 ' arriving. It becomes the buffer that the next read is appended to.
                 ' Otherwise every sentence in it has been parsed, and the buffer is emptied.
-                If mSplit(mSplit.Length - 1) <> "" Then
-                    If Not IsValid(mSplit(mSplit.Length - 1)) Then
-                        mOldString = mSplit(mSplit.Length - 1)
-                    Else
-                        mOldString = ""
-                    End If
+                If mSplit(mSplit.Length - 1) <> "" AndAlso Not IsValid(mSplit(mSplit.Length - 1)) Then
+                    mOldString = mSplit(mSplit.Length - 1)
                 Else
                     mOldString = ""
                 End If
